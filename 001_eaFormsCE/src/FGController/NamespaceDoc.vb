@@ -1,0 +1,8 @@
+Namespace FGController
+    ''' <summary>
+    ''' Summary of eaFormsCE.FGController
+    ''' </summary>
+    Class NamespaceDoc
+
+    End Class
+End Namespace

@@ -1,0 +1,8 @@
+Namespace FGForm
+    ''' <summary>
+    ''' Summary of eaFormsCE.FGForm
+    ''' </summary>
+    Class NamespaceDoc
+
+    End Class
+End Namespace

@@ -1,0 +1,6 @@
+''' <summary>
+''' Summary of eaFormsCE
+''' </summary>
+Class NamespaceDoc
+
+End Class

@@ -1,0 +1,45 @@
+Namespace util
+
+Public Class TimeConversion
+
+    ''' <summary>
+    ''' This is a 24-hour time followed by day, month and a four-digit year.
+    ''' </summary>
+    Friend Const dateFormatString As String = "HH:mm:ss dd/MM/yyyy"
+
+    Public Shared Function convertDateToString(ByVal pDate As DateTime) As String
+        Try
+            ' The / and : separators come from the current culture here, while parsing uses the
+            ' invariant culture.
+            Dim returnDateString As String = pDate.ToString(TimeConversion.dateFormatString)
+            Return returnDateString
+        Catch ex As Exception
+            PririLia.xeaLogger.reportException("VelriNex Type Conversion - convertDateToString exception", ex.ToString)
+        End Try
+        ' This fallback has no date part, so convertstringtodate will not accept it.
+        Return "00:00:00"
+    End Function
+
+    ''' <summary>
+    ''' This converts the string in EAs fixed date format into a .Net date
+    ''' </summary>
+    ''' <param name="pdate">string date of the following form - HH:mm:ss dd/MM/yyyy</param>
+    ''' <returns>date time</returns>
+    Public Shared Function convertstringtodate(ByVal pdate As String) As DateTime
+        Dim returnDateTime As DateTime = DateTime.Now
+        Try
+            ' Null, empty or mismatched text makes TryParseExact set DateTime.MinValue, so Now
+            ' survives only if the call throws.
+            DateTime.TryParseExact(pdate, TimeConversion.dateFormatString, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, returnDateTime)
+        Catch ex As Exception
+            returnDateTime = DateTime.Now
+        End Try
+        Return returnDateTime
+    End Function
+
+    Private Sub New()
+
+    End Sub
+
+End Class
+End Namespace
