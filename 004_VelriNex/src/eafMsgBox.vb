@@ -40,7 +40,7 @@ Public Class eafMsgBox
         Catch ex As Exception
             ' If building or showing the dialog throws, the error is logged and the caller gets
             ' Cancel. So Cancel can also mean the dialog never answered.
-            velvivanLogger.reportException(ex.ToString, "")
+            xeaLogger.reportException(ex.ToString, "")
         End Try
 
         Return MsgBoxResult.Cancel

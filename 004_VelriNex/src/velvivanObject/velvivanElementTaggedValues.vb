@@ -34,7 +34,7 @@ Namespace velvivanObject
                     End If
                 Next
             Catch ex As Exception
-                velvivanLogger.reportException("VelriNex Tagged Value Functions - Get Tagged value Data error ", ex.ToString)
+                xeaLogger.reportException("VelriNex Tagged Value Functions - Get Tagged value Data error ", ex.ToString)
             End Try
             Return ""
         End Function
@@ -57,7 +57,7 @@ Namespace velvivanObject
                     End If
                 Next
             Catch ex As Exception
-                velvivanLogger.reportException("VelriNex Tagged Value Functions - Get Tagged value Data error ", ex.ToString)
+                xeaLogger.reportException("VelriNex Tagged Value Functions - Get Tagged value Data error ", ex.ToString)
             End Try
             Return Nothing
         End Function
@@ -80,7 +80,7 @@ Namespace velvivanObject
             Try
                 ' A locked element is left alone, and False is returned before any lookup.
                 If pElement.Locked Then
-                    velvivanLogger.write("Element " & pElement.Name & "islocked so tagged value " & pTVName & " has not been updated", velvivanLogger.VELVIVANLogLevel.Info, "")
+                    xeaLogger.write("Element " & pElement.Name & "islocked so tagged value " & pTVName & " has not been updated", xeaLogger.XEALogLevel.Info, "")
                     Return False
                 End If
                 'do not set the tagged value to nullif it has not got data
@@ -144,7 +144,7 @@ Namespace velvivanObject
                     End If
                 End If
             Catch ex As Exception
-                velvivanLogger.reportException("VelriNex Tagged Value Functions - Set Tagged value Data error ", ex.ToString)
+                xeaLogger.reportException("VelriNex Tagged Value Functions - Set Tagged value Data error ", ex.ToString)
             End Try
 
             ' False is also returned when pValue is empty and pAllowNullValue is False, and after
@@ -161,7 +161,7 @@ Namespace velvivanObject
                     Next
                 End If
             Catch ex As Exception
-                velvivanLogger.reportException("VelriNex Tagged Value Functions -  out TVs exception", ex.ToString)
+                xeaLogger.reportException("VelriNex Tagged Value Functions -  out TVs exception", ex.ToString)
             End Try
 
 
@@ -213,7 +213,7 @@ Namespace velvivanObject
                     Next
                     Return vReturnTaggedValues
                 Catch ex As Exception
-                    velvivanLogger.reportException("getListOfTaggedValuesForElement exception", ex.ToString)
+                    xeaLogger.reportException("getListOfTaggedValuesForElement exception", ex.ToString)
                 End Try
             Else 'use the MDG definitions
                 Try 'populating tagged values from MDG
@@ -246,7 +246,7 @@ Namespace velvivanObject
                     End If
                     Return vReturnTaggedValues
                 Catch ex As Exception
-                    velvivanLogger.reportException("getListOfTaggedValuesForElement MDG exception", ex.ToString)
+                    xeaLogger.reportException("getListOfTaggedValuesForElement MDG exception", ex.ToString)
                 End Try
             End If
             ' Reached only after an exception. Nothing means failure, while an empty list means no
@@ -285,7 +285,7 @@ Namespace velvivanObject
                     vReturnTaggedValues.Add(EADatabaseResults.findFirstTextBetween(vTV, "<Property>", "</Property>"))
                 Next
             Catch ex As Exception
-                velvivanLogger.reportException("getListOfTaggedValuesForStereotypedElement MDG exception", ex.ToString)
+                xeaLogger.reportException("getListOfTaggedValuesForStereotypedElement MDG exception", ex.ToString)
             End Try
             ' Always returns a list, empty after an exception, never Nothing.
             Return vReturnTaggedValues
@@ -341,7 +341,7 @@ Namespace velvivanObject
                     Return tv.Value
                 End If
             Catch ex As Exception
-                velvivanLogger.reportException("VelriNex Tagged Value Functions - Unable to print tagged value for TV: " & tv.Name, ex.ToString)
+                xeaLogger.reportException("VelriNex Tagged Value Functions - Unable to print tagged value for TV: " & tv.Name, ex.ToString)
                 Return ""
             End Try
         End Function

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class velvivanLogger
+Partial Class xeaLogger
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -22,7 +22,7 @@ Partial Class velvivanLogger
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(velvivanLogger))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(xeaLogger))
         Me.LBTrace = New System.Windows.Forms.ListBox
         Me.RBCritical = New System.Windows.Forms.RadioButton
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
@@ -207,7 +207,7 @@ Partial Class velvivanLogger
         Me.BTCopyToClipboard.Text = "Copy text to Clipboard"
         Me.BTCopyToClipboard.UseVisualStyleBackColor = True
         '
-        'velvivanLogger
+        'xeaLogger
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -215,7 +215,7 @@ Partial Class velvivanLogger
         Me.Controls.Add(Me.SplitContainer1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimumSize = New System.Drawing.Size(720, 400)
-        Me.Name = "velvivanLogger"
+        Me.Name = "xeaLogger"
         Me.Text = "DorviBex Logger"
         Me.TopMost = True
         Me.GroupBox1.ResumeLayout(False)

@@ -1,17 +1,27 @@
 Option Strict On
 Imports System.IO
 
-Public Class velvivanLogger
+Public Class xeaLogger
 
     ''' <summary>
     ''' The numeric order is what the filter in write compares, so reordering these values changes
     ''' which messages pass.
     ''' </summary>
-    Enum VELVIVANLogLevel
+    Enum XEALogLevel
         Information = 0
         Application = 1
         Critical = 2
         Exception = 3
+        Info = Information
+        [Error] = Application
+        Emergency = Information
+        Detail = Exception
+        Detailed = Exception
+        MostDetail = Exception
+        MessagesMost = Exception
+        DEBUG = Exception
+        xeaFullTrace = Exception
+        XEALogOff = 4
     End Enum
     Public Shared LogFileRoot As String = "eaFormsLogFile"
 
@@ -20,13 +30,13 @@ Public Class velvivanLogger
     ''' <summary>
     ''' The form is built when the shared fields initialise, before the first write.
     ''' </summary>
-    Dim Shared theTraceWindow As New velvivanLogger()
+    Dim Shared theTraceWindow As New xeaLogger()
     Dim Shared _logFileNameRoot As String = ""
     Dim Shared _logFileName As String = ""
     Shared myStreamWriter As StreamWriter
     Dim Shared _LogFileOn As Boolean = My.Settings.LoggingOn
     Dim Shared _TracingOn As Boolean = My.Settings.TracingOn
-    Dim Shared _TraceLevel As VELVIVANLogLevel = CType(My.Settings.TraceLevel, VELVIVANLogLevel)
+    Dim Shared _TraceLevel As XEALogLevel = CType(My.Settings.TraceLevel, XEALogLevel)
 
     Private detailsDictionary As New Dictionary(Of Integer, String)
     Dim Shared _criticalcount As Integer = 0
@@ -41,7 +51,7 @@ Public Class velvivanLogger
 
         ' Rereads settings that may have changed since the shared fields were first set.
         _TracingOn = My.Settings.TracingOn
-        _TraceLevel = CType(My.Settings.TraceLevel, VELVIVANLogLevel)
+        _TraceLevel = CType(My.Settings.TraceLevel, XEALogLevel)
         _LogFileOn = My.Settings.LoggingOn
 
     End Sub
@@ -57,11 +67,11 @@ Public Class velvivanLogger
             ShowTraceWindow(_TracingOn)
         End Set
     End Property
-    Public Shared Property TraceLevel() As VELVIVANLogLevel
+    Public Shared Property TraceLevel() As XEALogLevel
         Get
             Return _TraceLevel
         End Get
-        Set(value As VELVIVANLogLevel)
+        Set(value As XEALogLevel)
             _TraceLevel = value
             My.Settings.TraceLevel = value
             My.Settings.Save()
@@ -101,10 +111,10 @@ Public Class velvivanLogger
     Private Shared Sub EnsureTraceWindowAvailable()
         If Not theTraceWindow Is Nothing Then
             If theTraceWindow.IsDisposed Then
-                theTraceWindow = New velvivanLogger
+                theTraceWindow = New xeaLogger
             End If
         Else
-            theTraceWindow = New velvivanLogger
+            theTraceWindow = New xeaLogger
         End If
     End Sub
     Private Shared Sub ShowWindow(ByVal pShow As Boolean)
@@ -130,7 +140,7 @@ Public Class velvivanLogger
             write(pInfo)
         End If
     End Sub
-    Public Shared Sub write(ByVal s As String, Optional ByVal level As VELVIVANLogLevel = VELVIVANLogLevel.Information, Optional ByVal details As String = "")
+    Public Shared Sub write(ByVal s As String, Optional ByVal level As XEALogLevel = XEALogLevel.Information, Optional ByVal details As String = "")
 
         ' Any failure while tracing or writing the file is swallowed here, so write never throws
         ' to its caller.
@@ -138,7 +148,7 @@ Public Class velvivanLogger
             _infocount += 1
             'First we check that the trace window exists and if it needs to, create it.
             If theTraceWindow Is Nothing Then
-                theTraceWindow = New velvivanLogger
+                theTraceWindow = New xeaLogger
             End If
 
             'Next we check the logging state and create the file if needed
@@ -231,30 +241,30 @@ Public Class velvivanLogger
     End Sub
 
     Private Sub RBException_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBException.CheckedChanged
-        _TraceLevel = VELVIVANLogLevel.Exception
-        My.Settings.TraceLevel = CInt(VELVIVANLogLevel.Exception)
+        _TraceLevel = XEALogLevel.Exception
+        My.Settings.TraceLevel = CInt(XEALogLevel.Exception)
         My.Settings.Save()
         btMarker.Enabled = True
     End Sub
 
     Private Sub RBCritical_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBCritical.CheckedChanged
-        _TraceLevel = VELVIVANLogLevel.Critical
-        My.Settings.TraceLevel = CInt(VELVIVANLogLevel.Critical)
+        _TraceLevel = XEALogLevel.Critical
+        My.Settings.TraceLevel = CInt(XEALogLevel.Critical)
         My.Settings.Save()
         btMarker.Enabled = True
     End Sub
 
     Private Sub RBApplication_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBApplication.CheckedChanged
-        _TraceLevel = VELVIVANLogLevel.Application
-        My.Settings.TraceLevel = CInt(VELVIVANLogLevel.Application)
+        _TraceLevel = XEALogLevel.Application
+        My.Settings.TraceLevel = CInt(XEALogLevel.Application)
         My.Settings.Save()
         btMarker.Enabled = True
 
     End Sub
 
     Private Sub RBAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RBAll.CheckedChanged
-        _TraceLevel = VELVIVANLogLevel.Information
-        My.Settings.TraceLevel = CInt(VELVIVANLogLevel.Information)
+        _TraceLevel = XEALogLevel.Information
+        My.Settings.TraceLevel = CInt(XEALogLevel.Information)
         My.Settings.Save()
         btMarker.Enabled = True
     End Sub
@@ -294,7 +304,7 @@ Public Class velvivanLogger
     End Sub
 
 
-    Private Sub velvivanLogger_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub xeaLogger_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Any close turns tracing off and saves that setting, so the window stays hidden in later
         ' sessions until TracingOn is set again.
         TracingOn = False
@@ -310,16 +320,16 @@ Public Class velvivanLogger
 
         ' Setting Checked raises CheckedChanged, which saves the same level again.
         Select Case _TraceLevel
-            Case VELVIVANLogLevel.Critical
+            Case XEALogLevel.Critical
                 RBCritical.Checked = True
                 btMarker.Enabled = True
-            Case VELVIVANLogLevel.Application
+            Case XEALogLevel.Application
                 RBApplication.Checked = True
                 btMarker.Enabled = True
-            Case VELVIVANLogLevel.Information
+            Case XEALogLevel.Information
                 RBAll.Checked = True
                 btMarker.Enabled = True
-            Case VELVIVANLogLevel.Exception
+            Case XEALogLevel.Exception
                 RBException.Checked = True
                 btMarker.Enabled = True
         End Select
@@ -380,10 +390,10 @@ Public Class velvivanLogger
             Dim st1 As StackTrace = New StackTrace
             Dim method As String = st1.GetFrame(1).GetMethod.Name
             Dim [module] As String = st1.GetFrame(1).GetMethod.ReflectedType.Name
-            write([module] & ">>" & method & " error: " & s, VELVIVANLogLevel.Application, errorString)
+            write([module] & ">>" & method & " error: " & s, XEALogLevel.Application, errorString)
         Catch ex As Exception
             ' The fallback is logged as Critical, so it shows at Critical and Exception settings.
-            write("VELVIVANLogger: reportApplication exception", VELVIVANLogLevel.Critical, ex.ToString)
+            write("VELVIVANLogger: reportApplication exception", XEALogLevel.Critical, ex.ToString)
         End Try
 
     End Sub
@@ -396,9 +406,9 @@ Public Class velvivanLogger
             Dim [module] As String = st1.GetFrame(1).GetMethod.ReflectedType.Name
             ' This logs at Application level, so it passes the filter under the same settings as
             ' reportApplicationError.
-            write([module] & ">>" & method & " exception: " & s, VELVIVANLogLevel.Application, errorString)
+            write([module] & ">>" & method & " exception: " & s, XEALogLevel.Application, errorString)
         Catch ex As Exception
-            write("VELVIVANLogger: reportException exception", VELVIVANLogLevel.Critical, ex.ToString)
+            write("VELVIVANLogger: reportException exception", XEALogLevel.Critical, ex.ToString)
         End Try
 
 
@@ -410,9 +420,9 @@ Public Class velvivanLogger
             Dim st1 As StackTrace = New StackTrace
             Dim method As String = st1.GetFrame(1).GetMethod.Name
             Dim [module] As String = st1.GetFrame(1).GetMethod.ReflectedType.Name
-            write([module] & ">>" & method & " error: " & s, VELVIVANLogLevel.Critical, errorString)
+            write([module] & ">>" & method & " error: " & s, XEALogLevel.Critical, errorString)
         Catch ex As Exception
-            write("VELVIVANLogger: Error reporting error", VELVIVANLogLevel.Critical, ex.ToString)
+            write("VELVIVANLogger: Error reporting error", XEALogLevel.Critical, ex.ToString)
         End Try
     End Sub
     Public Shared Property InfoCount() As Integer
