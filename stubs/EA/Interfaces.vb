@@ -123,8 +123,10 @@ Namespace EA
         ReadOnly Property IsVersionControlled As Boolean
         Property Name As String
         ReadOnly Property ObjectType As ObjectType
+        ReadOnly Property PackageID As Integer
         Property PackageGUID As String
         ReadOnly Property Packages As Collection
+        ReadOnly Property Diagrams As Collection
         Property ParentID As Integer
         Property StereotypeEx As String
         Function Update() As Boolean
@@ -148,6 +150,7 @@ Namespace EA
         Property [Alias] As String
         Property AllowDuplicates As Boolean
         ReadOnly Property AttributeID As Integer
+        Property AttributeGUID As String
         Property Container As String
         Property Containment As String
         Property [Default] As String
@@ -177,6 +180,7 @@ Namespace EA
     Public Interface Method
         Property [Alias] As String
         ReadOnly Property MethodID As Integer
+        Property MethodGUID As String
         Property Name As String
         Property Notes As String
         ReadOnly Property ObjectType As ObjectType
@@ -226,6 +230,8 @@ Namespace EA
     Public Interface Diagram
         ReadOnly Property DiagramID As Integer
         ReadOnly Property DiagramObjects As Collection
+        Property DiagramGUID As String
+        Function Update() As Boolean
         Property Name As String
         Property Notes As String
     End Interface
