@@ -69,12 +69,12 @@ Namespace MDG
       Dim lResult As New ArrayList
       Try
         getListOfMDGs(pRepository)
-        For Each mdg In _ListOfMDGs
+        For Each lMDGEntry In _ListOfMDGs
           ' The shown text follows the alias-else-name rule that getMDGKeyFromName relies on.
-          If mdg.Value.MDGalias <> "" Then
-            lResult.Add(mdg.Value.MDGalias)
+          If lMDGEntry.Value.MDGalias <> "" Then
+            lResult.Add(lMDGEntry.Value.MDGalias)
           Else
-            lResult.Add(mdg.Value.MDGname)
+            lResult.Add(lMDGEntry.Value.MDGname)
           End If
         Next
       Catch ex As Exception
@@ -341,8 +341,8 @@ Namespace MDG
     Private Shared Function getMDGFilename(ByVal pMDGname As String) As String
       Try
         Dim lMDG As MDGDescriptions = Nothing
-        For Each mdg In _ListOfMDGs
-          lMDG = mdg.Value
+        For Each lMDGEntry In _ListOfMDGs
+          lMDG = lMDGEntry.Value
           If lMDG.MDGid = pMDGname Then
             Return lMDG.FullFilename
           End If
@@ -492,7 +492,7 @@ Namespace MDG
                                             lelement = True
                                             Continue For
                                           End If
-                                          If isValidConnectorType(att.Value) Then
+                                          If xeaObject.xeaConnector.isValidConnectorType(att.Value) Then
                                             lStereoTypeInfo.MDGType = att.Value
                                             lconnector = True
                                             Continue For

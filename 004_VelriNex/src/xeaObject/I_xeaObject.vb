@@ -6,6 +6,10 @@ Namespace xeaObject
 Public Interface I_xeaObject
     ReadOnly Property xeaType As xeaObjectType
     Property EAItemObject As Object
+    Property EAName As String
+    Property EAID As Integer
+    Property EAStereotype As String
+    Property EAItemType As String
     Function getValue(ByRef pRepository As EA.Repository, ByVal pFieldName As String) As String
     Function setValue(ByRef pRepository As EA.Repository, ByVal pFieldName As String, ByVal pValue As String, ByVal isRTF As Boolean) As Boolean
 End Interface
@@ -19,6 +23,11 @@ Public Enum xeaObjectType
     Connector = 2
     Attribute = 3
     Method = 4
+    ' The names the parts use for the same values.
+    etElement = Element : otElement = Element : xeaElement = Element : eaElement = Element
+    eaFormElement = Element : XObjectTypeElement = Element : EAElClassifier = Element : ElementItemType = Element
+    etConnector = Connector : xeaConnector = Connector : eaConnector = Connector : eaFormConnector = Connector
+    DiagramItemType = 5
 End Enum
 
 End Namespace

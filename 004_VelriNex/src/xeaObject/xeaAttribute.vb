@@ -15,7 +15,7 @@ Public Class xeaAttribute
     ' required for all xeaObjects
     '*********
 #Region "    Inteface I_xeaObject 'Attribute'"
-    Public Property EAName As String
+    Public Property EAName As String Implements I_xeaObject.EAName
         Get
             Return _Name
         End Get
@@ -35,7 +35,7 @@ Public Class xeaAttribute
             _EAFObject = value
         End Set
     End Property
-    Public Property EAID As Integer
+    Public Property EAID As Integer Implements I_xeaObject.EAID
         Get
             Return _ID
         End Get
@@ -43,7 +43,7 @@ Public Class xeaAttribute
             _ID = value
         End Set
     End Property
-    Public Property EAItemType As String
+    Public Property EAItemType As String Implements I_xeaObject.EAItemType
         Get
             Return _ItemType
         End Get
@@ -51,7 +51,7 @@ Public Class xeaAttribute
             _ItemType = value
         End Set
     End Property
-    Public Property EAStereotype As String
+    Public Property EAStereotype As String Implements I_xeaObject.EAStereotype
         Get
             Return _Stereotype
         End Get

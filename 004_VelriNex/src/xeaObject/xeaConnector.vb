@@ -18,7 +18,7 @@ Public Class xeaConnector
     Implements I_xeaObject
 
     Private _Name As String
-    Public Property EAName() As String
+    Public Property EAName() As String Implements I_xeaObject.EAName
         Set(name As String)
             _Name = name
         End Set
@@ -28,7 +28,7 @@ Public Class xeaConnector
     End Property
 
     Private _ID As Integer
-    Public Property EAID() As Integer
+    Public Property EAID() As Integer Implements I_xeaObject.EAID
         Set(ID As Integer)
             _ID = ID
         End Set
@@ -48,7 +48,7 @@ Public Class xeaConnector
     End Property
 
     Private _ItemType As String
-    Public Property EAItemType() As String
+    Public Property EAItemType() As String Implements I_xeaObject.EAItemType
         Set(type As String)
             _ItemType = type
         End Set
@@ -58,7 +58,7 @@ Public Class xeaConnector
     End Property
 
     Private _Stereotype As String
-    Public Property EAStereotype() As String
+    Public Property EAStereotype() As String Implements I_xeaObject.EAStereotype
         Set(type As String)
             _Stereotype = type
         End Set

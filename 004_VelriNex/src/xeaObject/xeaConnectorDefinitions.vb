@@ -95,7 +95,7 @@ Public Class xeaConnectorDefinitions
     ''' The list isValidConnectorType checks against; matching is exact and case-sensitive, so a new
     ''' type must be added here with its exact spelling.
     ''' </summary>
-    Friend Shared validConnectorTypes() As String = New String() {cctAbstraction, cctAggregation, cctAssembly, cctAssociation, cctCollaboration, cctCommunicationPath, cctConnector,
+    Public Shared validConnectorTypes() As String = New String() {cctAbstraction, cctAggregation, cctAssembly, cctAssociation, cctCollaboration, cctCommunicationPath, cctConnector,
                                                         cctControlFlow, cctDelegate, cctDependency, cctDeployment, cctERLink, cctExtension, cctGeneralization,
                                                         cctInformationFlow, cctInstantiation, cctInterruptFlow, cctManifest, cctNesting, cctNoteLink, cctObjectFlow,
                                                         cctPackage, cctProtocolConformance, cctProtocolTransition, cctRealisation,

@@ -2,7 +2,6 @@ Option Strict Off
 
 Imports System.Linq
 Imports EA
-Imports VelriNex.velriNexConstants
 Imports PririLia
 Imports EAConstants = EA.ObjectType
 
@@ -34,7 +33,7 @@ Public Class xeaElement
     ''' The name of the object - for all objects types - EA standard
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property EAName As String
+    Public Property EAName As String Implements I_xeaObject.EAName
 
 
     ''' <summary>
@@ -55,19 +54,19 @@ Public Class xeaElement
     ''' The ID of the item in the model - for all objects types - EA standard
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property EAID As Integer
+    Public Property EAID As Integer Implements I_xeaObject.EAID
 
     ''' <summary>
     ''' The actual object of the element within the model - for all objects - EA standard
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property EAItemType As String
+    Public Property EAItemType As String Implements I_xeaObject.EAItemType
 
     ''' <summary>
     ''' The optional sub type of the element - based on strereotypes
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property EAStereotype As String
+    Public Property EAStereotype As String Implements I_xeaObject.EAStereotype
 
 
     ''' <summary>

@@ -266,11 +266,11 @@ End Class
 Public Class xeaMethod
     Implements I_xeaObject
 
-    Public Property EAName As String
+    Public Property EAName As String Implements I_xeaObject.EAName
     Public Property EAItemObject As Object Implements I_xeaObject.EAItemObject
-    Public Property EAID As Integer
-    Public Property EAItemType As String
-    Public Property EAStereotype As String
+    Public Property EAID As Integer Implements I_xeaObject.EAID
+    Public Property EAItemType As String Implements I_xeaObject.EAItemType
+    Public Property EAStereotype As String Implements I_xeaObject.EAStereotype
     Public Property EAMetaType As String
 
     Public ReadOnly Property xeaType As xeaObjectType Implements I_xeaObject.xeaType

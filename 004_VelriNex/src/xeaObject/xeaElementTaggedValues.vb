@@ -3,14 +3,14 @@ Imports System.Windows.Forms
 Imports VelriNex.EAUtil
 Imports VelriNex.MDG
 
-Namespace velvivanObject
+Namespace xeaObject
     ''' <summary>
     ''' xTool functions and operations for the tagged values.
     ''' This class contains just the xTool & Element TaggeValues routiness 
     ''' Use velvivanObjectTags() for Tagged Value information not from element or project
     ''' </summary>
     ''' <remarks></remarks>
-    Public Class velvivanElementTaggedValues
+    Public Class xeaElementTaggedValues
 
         ''' <summary>
         ''' Get the value of a Tagged Value from an element
@@ -195,7 +195,7 @@ Namespace velvivanObject
                 pObjectProperties = "t_objectproperties"
             End If
             ' An empty name and cNOMDG both mean that no technology is selected.
-            If pMDG = "" Or pMDG = velvivanElementDefinitions.cNOMDG Then 'no MDG selected, return the EA tagged values
+            If pMDG = "" Or pMDG = xeaElementDefinitions.cNOMDG Then 'no MDG selected, return the EA tagged values
                 Try
                     vReturnTaggedValues.Clear()
                     ' Distinct removes repeats. The list is returned in the order the database

@@ -1,8 +1,8 @@
-Namespace velvivanObject
+Namespace xeaObject
     ''' <summary>
     ''' Enterprise Architect element type definitions
     ''' </summary>
-    Public Class velvivanElementDefinitions
+    Public Class xeaElementDefinitions
         ''' <summary>
         ''' The class only holds constants and shared arrays. Values are matched as plain strings,
         ''' so each must equal exactly the text it is compared with. "Package" is also the value of
