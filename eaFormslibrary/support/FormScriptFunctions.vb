@@ -1,15 +1,13 @@
-Imports eaFormsGenerator.Globals
 Imports PririLia
 Imports PririLia.xeaLogger
 Imports VelriNex.eafMsgBox
 Imports EA
 Imports VelriNex
-Imports eaFormslibrary
 Imports eaFormslibrary.EFCP
 
 
 Namespace support
-Friend Class FormScriptFunctions
+Public Class FormScriptFunctions
     ''' <summary>
     ''' Runs the script's "main" routine. Returns True only when a script longer than 10 characters
     ''' ran without an exception; otherwise it returns False.
@@ -20,14 +18,14 @@ Friend Class FormScriptFunctions
             Try
                 ' A leading "JScript" or "VBScript" tag picks the language and is cut off before
                 ' the code is added. Untagged scripts run as VBScript.
-                If Left(pScript, 7) = "JScript" Then
+                If Strings.Left(pScript, 7) = "JScript" Then
                     sc.Language = "JScript"
-                    pScript = Right(pScript, Len(pScript) - 7)
+                    pScript = Strings.Right(pScript, Len(pScript) - 7)
                     pScript.Trim()
                 Else
-                    If Left(pScript, 8) = "VBScript" Then
+                    If Strings.Left(pScript, 8) = "VBScript" Then
                         sc.Language = "VBScript"
-                        pScript = Right(pScript, Len(pScript) - 8)
+                        pScript = Strings.Right(pScript, Len(pScript) - 8)
                         pScript.Trim()
                     End If
                     sc.Language = "VBScript"
