@@ -224,9 +224,10 @@ Namespace EA
         Friend Property StoredLocked As Boolean
         Friend Property StoredMetaType As String = ""
 
-        ''' <summary>The lock is applied at once, as the host does, without Update.</summary>
+        ''' <summary>The lock is applied and read at once, as the host does, without Update.</summary>
         Public Property Locked As Boolean Implements EA.Element.Locked
             Get
+                If ElementID <> 0 Then StoredLocked = CInt(If(Repo.Scalar("SELECT IFNULL(Locked, 0) FROM t_object WHERE Object_ID=@p0", ElementID), 0)) <> 0
                 Return StoredLocked
             End Get
             Set(value As Boolean)

@@ -186,6 +186,8 @@ Partial Class FB_Form
             If Not FB_Panel.CheckAdviseSizeChangeToFBFormEvent() Then
                 AddHandler FB_Panel.AdviseSizeChangeToFBForm, AddressOf resizeForm
             End If
+            ' The definition editor tells the new size the same way, however it was opened.
+            AddHandler EditFD.AdviseSizeChangeToFBForm, AddressOf resizeForm
 
 
             ' this is because the panel width fields get set without an update being done.
@@ -245,6 +247,7 @@ Partial Class FB_Form
             EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
             EFCP.eaf_FD.width = sender.width
 
+            RemoveHandler EditFD.AdviseSizeChangeToFBForm, AddressOf resizeForm
             ' starting the do it yourself event. 
             RaiseEvent FormClosedEvent(True)
 

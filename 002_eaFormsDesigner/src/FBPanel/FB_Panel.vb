@@ -5,6 +5,7 @@ Imports eaFormslibrary.I_ControlProperties
 Imports eaFormslibrary.ControlProperties.ControlProperties
 Imports eaFormslibrary.FormDefinitions
 Imports System.Drawing
+Imports PririLia
 Imports PririLia.xeaLogger
 Imports VelriNex.xeaObject
 Imports VelriNex.xeaConstants

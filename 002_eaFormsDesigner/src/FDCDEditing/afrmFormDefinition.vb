@@ -602,13 +602,14 @@ Class afrmFormDefinition
 
     Private Sub btPreLoadScript_Click(sender As Object, e As EventArgs) Handles btPreLoadScript.Click
         Try
-            Dim script As New frmPreLoadScript(EFCP.eaf_FD.PreLoadScript)
+            Dim script As New FMSupport.frmScript With {.Text = "Preload script"}
+            script.tbScript.Text = EFCP.eaf_FD.PreLoadScript
             ' Cancel leaves the script unchanged and marks the button red; OK writes the script to
             ' the definition at once and marks it green.
             If script.ShowDialog <> Windows.Forms.DialogResult.OK Then
                 btPreLoadScript.BackColor = Drawing.Color.Red
             Else
-                EFCP.eaf_FD.PreLoadScript = script.myScript
+                EFCP.eaf_FD.PreLoadScript = script.tbScript.Text
                 btPreLoadScript.BackColor = Drawing.Color.Green
             End If
             script.Dispose()

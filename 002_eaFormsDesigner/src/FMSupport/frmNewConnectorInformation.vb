@@ -12,6 +12,8 @@ Friend Class frmNewConnectorInformation
 #Region "Form"
     Private Sub frmNewConnectorInformation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
+            ' As for element forms, btSave fills in a new definition, not the one selected.
+            eaFormslibrary.EFCP.eaf_FD = New eaFormslibrary.FormDefinitions.FormDefinition
             ' Must match the sentinel compared in btSave_Click, which overrides the designer's
             ' text; otherwise the placeholder is accepted as a name.
             tbName.Text = "Enter a unique name for form"

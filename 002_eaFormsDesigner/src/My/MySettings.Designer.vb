@@ -245,3 +245,15 @@ Namespace My
         End Property
     End Class
 End Namespace
+
+Namespace My
+    ''' <summary>Gives My.Settings, the accessor the settings class above lacked.</summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module MySettingsProperty
+        Friend ReadOnly Property Settings() As Global.eaFormsDesigner.My.MySettings
+            Get
+                Return Global.eaFormsDesigner.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
