@@ -153,7 +153,7 @@ Partial Public Class FG_Form
             '----------------------------------------------------------------------------
 
 
-            FG_FormPanel = New eaFormsGenerator.FGPanel.FG_Panel(pEAItem, pFormDefinition, My.Settings.EnableToolTips, eaFormsDialogs.configuredProgramsDictionary, False)
+            FG_FormPanel = New eaFormsGenerator.FGPanel.FG_Panel(pEAItem, pFormDefinition, My.Settings.EnableToolTips, eaFormsDialogs.configuredProgramsDictionary.g, False)
             FG_FormPanel.Margin = New System.Windows.Forms.Padding(0)
             FG_FormPanel.Dock = DockStyle.Fill
             FG_FormPanel.Location = New System.Drawing.Point(0, 0)

@@ -257,3 +257,15 @@ Partial Friend NotInheritable Class MySettings
     End Property
 End Class
 End Namespace
+
+Namespace My
+    ''' <summary>Gives My.Settings, the accessor the settings class above lacked.</summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module MySettingsProperty
+        Friend ReadOnly Property Settings() As Global.eaFormsCE.My.MySettings
+            Get
+                Return Global.eaFormsCE.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace

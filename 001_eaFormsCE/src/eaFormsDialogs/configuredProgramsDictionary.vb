@@ -26,6 +26,18 @@ Friend Class configuredProgramsDictionary
         End Get
     End Property
 
+    ' the names the dialogs use for g
+    Friend Shared ReadOnly Property dictionaryConfiguredPrograms() As Dictionary(Of String, String)
+        Get
+            Return g
+        End Get
+    End Property
+    Friend Shared ReadOnly Property extensions() As Dictionary(Of String, String)
+        Get
+            Return g
+        End Get
+    End Property
+
     ' a hack on the g property
     ' it allows you to deserialize the current g within
     ' debugging mode with watch

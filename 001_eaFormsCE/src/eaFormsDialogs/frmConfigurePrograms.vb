@@ -119,8 +119,8 @@ Friend Class frmConfigurePrograms
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Rows are added in list order after init(). If Add throws, for example on a repeated
-    ''' extension, the remaining rows are skipped and the error is logged.
+    ''' Rows are added in list order after init(); each Add updates or adds the entry and saves the
+    ''' map.
     ''' </summary>
     Private Sub btSaveConfigurePrograms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSaveConfigurePrograms.Click
         Dim lvi As ListViewItem
@@ -132,7 +132,7 @@ Friend Class frmConfigurePrograms
             For Each lvi In Me.lvConfiguredPrograms.Items
                 extension = lvi.SubItems(0).Text
                 configuredProgram = lvi.SubItems(1).Text
-                configuredProgramsDictionary.dictionaryConfiguredPrograms.Add(extension, configuredProgram)
+                configuredProgramsDictionary.Add(extension, configuredProgram)
             Next
         Catch ex As Exception
             PririLia.xeaLogger.reportException(ex.ToString, "")

@@ -26,7 +26,7 @@ Namespace FGControls
 #Region "Declarations and variables"
 
         'My script
-        Public Property myDefaultValue() As String = "" Implements I_FG_Control.myDefaultValue
+        Public Property myDefaultValue() As String = ""
         Public Property myNextFormName As String = ""
         Public Property myScript As String = ""
 
@@ -819,7 +819,7 @@ Namespace FGControls
         Private Sub btAddPreConditionEvent(sender As Object, e As EventArgs)
             ' This is the object identity part of the routine
             Try
-                Dim lConstraintForm As New eaFormsGenerator.FGGadgets.frmConstraint(cConstraint_PreCondition, eaFormslibrary.EFCP.eaf_Repository, DirectCast(myPanel.EAItem.EAItemObject, EA.Constraint))
+                Dim lConstraintForm As New eaFormsGenerator.FGGadgets.frmConstraint(cConstraint_PreCondition, myPanel.Element, Nothing)
                 lConstraintForm.Text = " Add Pre-condition"
                 If lConstraintForm.ShowDialog() = DialogResult.OK Then
                     RaiseEvent RefreshForm("lvPreConditions")
@@ -832,7 +832,7 @@ Namespace FGControls
         Private Sub btPostConditionEvent(sender As Object, e As EventArgs)
             ' This is the object identity part of the routine
             Try
-                Dim lConstraintForm As New eaFormsGenerator.FGGadgets.frmConstraint(cConstraint_PostCondition, eaFormslibrary.EFCP.eaf_Repository, DirectCast(myPanel.EAItem.EAItemObject, EA.Constraint))
+                Dim lConstraintForm As New eaFormsGenerator.FGGadgets.frmConstraint(cConstraint_PostCondition, myPanel.Element, Nothing)
                 lConstraintForm.Text = " Add Post-condition"
                 If lConstraintForm.ShowDialog() = DialogResult.OK Then
                     RaiseEvent RefreshForm("lvPostConditions")

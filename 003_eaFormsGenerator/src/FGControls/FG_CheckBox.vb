@@ -19,7 +19,7 @@ Namespace FGControls
         Public Property myToolTip As String = ""
         Public Property Selected As Boolean = False
         Public Property myCD As ControlProperties.CheckBoxProperties
-        Public Property Name As String = "CheckBox"
+        Public Property Name As String = "CheckBox" Implements I_FG_Control.Name
 
         Friend Sub dispose() Implements I_FG_Control.dispose
             MyBase.Dispose()
@@ -104,7 +104,7 @@ Namespace FGControls
         End Sub
         Private myPanel As FG_Panel = Nothing
 
-        Public Function UpdateElement() As Boolean
+        Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
             Try
                 ' The lock switch is handled in CheckStateChanged and never goes through setValue.
                 ' Skipped cases return True, so they count as success.

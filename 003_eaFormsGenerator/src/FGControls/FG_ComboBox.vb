@@ -21,7 +21,7 @@ Namespace FGControls
         Public Property myCD As ComboBoxProperties
         Public Property myAutosize As Boolean = False
 
-        Public Property Name As String = "myNAME"
+        Public Property Name As String = "myNAME" Implements I_FG_Control.Name
 
         Friend Sub dispose() Implements I_FG_Control.dispose
             MyBase.Dispose()
@@ -126,7 +126,7 @@ Namespace FGControls
 
         Private myPanel As FG_Panel = Nothing
 
-        Public Function UpdateElement() As Boolean
+        Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
             Try
 
                 ' A locked or disabled box has nothing to write, so it counts as success.
@@ -138,7 +138,7 @@ Namespace FGControls
                     MandatoryNotEntered = True
                     Return False
                 End If
-                Dim test As Boolean = myPanel.EAItem.setValue(eaFormslibrary.EFCP.eaf_Repository, MyBase.Name, SelectedItem, False)
+                Dim test As Boolean = myPanel.EAItem.setValue(eaFormslibrary.EFCP.eaf_Repository, myCD.Datasource, SelectedItem, False)
                 If Not test Then Return test
                 ' Reload the saved element or connector so the panel holds the current object.
                 Select Case myPanel.EAItem.xeaType

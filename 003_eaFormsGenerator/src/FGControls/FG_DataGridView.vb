@@ -1334,7 +1334,7 @@ Namespace FGControls
 
 
         End Function
-        Public Function saveDatagridData() As Boolean Implements I_FG_Control.SaveData
+        Public Function saveDatagridData() As Boolean
             Try
                 ' The grid is written back in two passes: first pick the rows that need work, then
                 ' create or update each one.

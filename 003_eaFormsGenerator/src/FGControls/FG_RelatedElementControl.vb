@@ -32,7 +32,7 @@ Friend Class FG_RelatedElementControl
     Public Property ControlGUID As String = ""
     Public Property manFlag As Boolean = False
     Public Property myCD As eaFormslibrary.ControlProperties.RelatedElementProperties = Nothing
-    Public Property Name As String
+    Public Property Name As String Implements I_FG_Control.Name
 
     Private myToolTip As String = ""
     Dim RET As String = ""
@@ -257,7 +257,7 @@ Friend Class FG_RelatedElementControl
         initialFlag = False
     End Sub
 
-    Public Function UpdateElement() As Boolean
+    Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
         Try
 
             ' A locked panel skips all connector changes but still reports success, like every

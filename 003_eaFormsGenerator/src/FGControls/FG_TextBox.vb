@@ -2,7 +2,7 @@
 
 Imports EA
 Imports System.Windows.Forms
-Imports eaFormsGenerator.ControlSupportFunctions
+Imports eaFormsGenerator.FGControls.ControlSupportFunctions
 Imports eaFormslibrary.ControlProperties
 Imports VelriNex.util
 Imports VelriNex.xeaObject
@@ -30,8 +30,8 @@ Friend Class FG_TextBox
     ''' True when the control definition marks the field as mandatory; checked in updateElement.
     ''' </summary>
     Public ManFlag As Boolean = False
-    Public Shadows Property myCD As TextBoxProperties Implements I_FG_Control.myCD
-    Public Shadows Property Name As String = "myNAME"
+    Public Shadows Property myCD As TextBoxProperties
+    Public Shadows Property Name As String = "myNAME" Implements I_FG_Control.Name
     Friend Sub dispose() Implements I_FG_Control.dispose
         MyBase.Dispose()
     End Sub
@@ -86,6 +86,7 @@ Friend Class FG_TextBox
             Me.ReadOnly = pCD.isReadOnly
             Me.ReadOnly = myPanel.LockedItem
             MyBase.Name = pCD.name
+            Name = pCD.name
             ManFlag = pCD.Mandatory
             If pCD.Datasource = "element.Name" Then
                 ' The element name is kept to a single line.
@@ -138,12 +139,12 @@ Friend Class FG_TextBox
         ' Reached only after an exception was logged.
         Return False
     End Function
-    Public Property MandatoryNotEntered() As Boolean
+    Public Property MandatoryNotEntered() As Boolean Implements I_FG_Control.MandatoryNotEntered
         Get
             Return _MandatoryNotEntered
         End Get
         Set(ByVal value As Boolean)
-
+            _MandatoryNotEntered = value
         End Set
     End Property
 #End Region

@@ -17,6 +17,17 @@ Namespace FGControls
 
         Dim ColumnName() As String
         Dim ColumnWidths() As Integer
+
+        Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+            MyBase.New(pPanel, pCD, pToolTip)
+            Name = pCD.name
+            ColumnName = {"Name", "Notes"}
+            ColumnWidths = {40, 60}
+            ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+            initListView(0, 0)
+            populatelv()
+            AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+        End Sub
         Dim _MandatoryNotEntered As Boolean
 
         Friend Overloads Sub dispose()

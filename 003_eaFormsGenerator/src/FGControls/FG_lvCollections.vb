@@ -10,6 +10,17 @@ Partial Class FG_lvCollections
     'the column labels go here:
     Private ColumnName() As String
     Private ColumnWidths() As Integer
+
+    Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+        MyBase.New(pPanel, pCD, pToolTip)
+        Name = pCD.name
+        ColumnName = {"Name", "Notes"}
+        ColumnWidths = {40, 60}
+        ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+        initListView(0, 10)
+        populatelv()
+        AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+    End Sub
     Private _MandatoryNotEntered As Boolean
 
 

@@ -9,6 +9,17 @@ Partial Class FG_lvConnTags
     'the column labels go here:
     Private ColumnName() As String
     Private ColumnWidths() As Integer
+
+    Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+        MyBase.New(pPanel, pCD, pToolTip)
+        Name = pCD.name
+        ColumnName = {"Name", "Tagged Value"}
+        ColumnWidths = {40, 60}
+        ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+        initListView(0, 0)
+        populatelv()
+        AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+    End Sub
     Private _MandatoryNotEntered As Boolean
 
 

@@ -22,10 +22,18 @@ Namespace FGControls
         'Implements interface I_FG_Control  - provides standard functionality required by FG_Panel when interacting with a control
 
         Private ColumnName() As String
-        ''' <summary>
-        ''' The column arrays and the name property are not read in this file.
-        ''' </summary>
         Private ColumnWidths() As Integer
+
+        Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+            MyBase.New(pPanel, pCD, pToolTip)
+            Name = pCD.name
+            ColumnName = {"Name", "Notes"}
+            ColumnWidths = {40, 60}
+            ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+            initListView(0, 10)
+            populatelv()
+            AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+        End Sub
         ''' <summary>
         ''' Never assigned here, so MandatoryNotEntered always reads False.
         ''' </summary>

@@ -20,6 +20,19 @@ Namespace FGControls
 
         Private ColumnName() As String
         Private ColumnWidths() As Integer
+
+        Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+            MyBase.New(pPanel, pCD, pToolTip)
+            Name = pCD.name
+            ' CSV of the connector stereotypes to list ("" or "<All>" for all).
+            myComboListSource = pCD.ComboListSource
+            ColumnName = {"Name", "Type", "Stereotype"}
+            ColumnWidths = {40, 30, 30}
+            ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+            initListView(0, 0)
+            populatelv()
+            AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+        End Sub
         ''' <summary>
         ''' Never assigned here, so MandatoryNotEntered always reads False.
         ''' </summary>

@@ -16,6 +16,17 @@ Namespace FGControls
         Private ColumnName() As String
         Private ColumnWidths() As Integer
 
+        Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+            MyBase.New(pPanel, pCD, pToolTip)
+            Name = pCD.name
+            ColumnName = {"Name", "Notes"}
+            ColumnWidths = {40, 60}
+            ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+            initListView(0, 0)
+            populatelv()
+            AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+        End Sub
+
         Private _MandatoryNotEntered As Boolean
 
         Friend Overloads Sub dispose() Implements I_FG_Control.dispose
@@ -35,7 +46,7 @@ Namespace FGControls
             Return False
         End Function
 
-        Public Property MandatoryNotEntered As Boolean
+        Public Property MandatoryNotEntered As Boolean Implements I_FG_Control.MandatoryNotEntered
             Get
                 Return _MandatoryNotEntered
             End Get

@@ -18,6 +18,17 @@ Namespace FGControls
         Private ColumnName As String()
         Private ColumnWidths As Integer()
 
+        Friend Sub New(ByRef pPanel As Panel, ByVal pCD As eaFormslibrary.ControlProperties.ListViewProperties, pToolTip As ToolTip)
+            MyBase.New(pPanel, pCD, pToolTip)
+            Name = pCD.name
+            ColumnName = {"Name", "Notes"}
+            ColumnWidths = {40, 60}
+            ColumnSettings = New ColumnSettings(ColumnName, ColumnWidths)
+            initListView(0, 0)
+            populatelv()
+            AddHandler DoubleClick, AddressOf ListViewDoubleClickEvents
+        End Sub
+
         ''' <summary>
         ''' Always returns True, because this list writes nothing back to the element; edits are
         ''' saved through the dialog opened on double-click.
@@ -33,7 +44,7 @@ Namespace FGControls
         End Function
 
         Private _MandatoryNotEntered As Boolean = False
-        Public Property MandatoryNotEntered As Boolean
+        Public Property MandatoryNotEntered As Boolean Implements I_FG_Control.MandatoryNotEntered
             Get
                 Return _MandatoryNotEntered
             End Get

@@ -60,7 +60,7 @@ Namespace FGControls
         End Function
 
         Private _MandatoryNotEntered As Boolean = False
-        Public Property MandatoryNotEntered As Boolean
+        Public Property MandatoryNotEntered As Boolean Implements I_FG_Control.MandatoryNotEntered
             Get
                 Return _MandatoryNotEntered
             End Get

@@ -133,7 +133,7 @@ Namespace FGControls
                                 ' The result is kept in _dr before the dialog is disposed. Only OK
                                 ' reloads the list, so a cancel leaves it unchanged.
                                 .Dispose()
-                                If _dr = DialogResult.OK Then
+                                If _dr = System.Windows.Forms.DialogResult.OK Then
                                     populatelv()
                                     ' The panel is only rebuilt when the control sits directly in
                                     ' an FG_Panel.

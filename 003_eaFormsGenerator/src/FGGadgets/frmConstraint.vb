@@ -20,6 +20,7 @@ Friend Class frmConstraint
             tbType.Text = pType
             myElement = pelement
             myConstraint = pConstraint
+            myRepository = eaFormslibrary.EFCP.eaf_Repository
 
             ' Notes are converted from the repository's format to RTF for the editor; saving
             ' converts back. A missing constraint throws here and is logged, leaving the editor

@@ -1,3 +1,4 @@
+Imports PririLia
 Imports PririLia.xeaLogger
 Imports System.Collections.Specialized
 Imports EA

@@ -486,6 +486,10 @@ ErrorExit:
         CloseAndIgnore
         CloseUpdateAndLaunchEA
         RequiresMandatoryInputs
+        Cancel
+        Save
+        Delete
+        Back
     End Enum
 
     Friend Function SavePanelContents() As Boolean
@@ -567,6 +571,9 @@ errexit:
     End Function
 
     Public Enum PanelType
+        Undefined = 0
+        NotDefined = 0
+        notrequired = 0
         Form = 1
         Tab = 2
     End Enum
