@@ -16,7 +16,7 @@ rm -rf tests/out; mkdir -p tests/out
 status=0
 # One process for each test assembly: the parts keep shared state (EFCP, settings) in statics.
 for dll in "${dlls[@]}"; do
-  xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none -xml "tests/out/$(basename "$dll" .dll).xml" || status=$?
+  timeout 900 xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none -xml "tests/out/$(basename "$dll" .dll).xml" || status=$?
 done
 python3 - tests/out/*.xml <<'PY'
 import sys, xml.etree.ElementTree as ET

@@ -215,6 +215,7 @@ Public Class JobTests
     Public Sub E1_E6_FormDesignerOpensAndItsPreviewShowsTheSelectedElement()
         ConnectWithClassForm()
         S.RunTimeMode = False
+        EFCP.DesignerFSFilename = Path.Combine(TempDir(), "designer.xml") ' else closing asks where to save
         Click(Order, "MainMenu", "Open Form Designer", AddressOf CloseIt)
         Dim designer = Application.OpenForms.OfType(Of eaFormsDesigner.FormDesigner)().Single()
         Assert.True(designer.Visible)
