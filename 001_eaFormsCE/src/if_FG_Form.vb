@@ -145,7 +145,7 @@ Partial Public Class FG_Form
 
             Margin = New System.Windows.Forms.Padding(0)
             AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-            AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+            AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
 
 
 ' ------------------------------------------------------------------------------------------
@@ -190,6 +190,7 @@ Partial Public Class FG_Form
 
             ' The caption height is added so the definition height is left for the panel.
             Me.Size = New System.Drawing.Size(pFormDefinition.width, pFormDefinition.Height + captionHeight)
+            AutoSize = False
 
             AddHandler FormClosing, New FormClosingEventHandler(AddressOf Me.FormClosingHandler)
             ' Panel disposal is reported to the controller, and a close request from the panel

@@ -128,9 +128,16 @@ Public Class JobTests
     <Fact>
     Public Sub B1_EditElementOpensItsGeneratedFormAsADialog()
         ConnectWithClassForm()
-        Dim d = Click(Order, "MainMenu", "Edit Element Properties", AddressOf CloseIt)
+        Dim shown As Size, caption As Integer
+        Dim d = Click(Order, "MainMenu", "Edit Element Properties", Sub(f)
+                                                                      shown = f.Size
+                                                                      caption = f.Height - f.ClientSize.Height - (f.Width - f.ClientSize.Width)
+                                                                      CloseIt(f)
+                                                                  End Sub)
         Assert.IsType(Of eaFormsCE.FG_Form)(d.Seen.Single())
         Assert.Equal("Class form", d.Seen(0).Text)
+        ' The definition's 400 x 300 is the window's width and the height below its caption.
+        Assert.Equal(New Size(400, 300 + caption), shown)
         Assert.False(eaFormsCE.FGController.FG_Controller.CheckIfInPanelDictionary(Order.ElementID))
         Assert.True(Click(Qty, "MainMenu", "Edit Element Properties", AddressOf Yes).Has("not an valid eaForms item"))
     End Sub

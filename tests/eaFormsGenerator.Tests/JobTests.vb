@@ -65,6 +65,12 @@ Public Class JobTests
             Assert.Equal("A3", Reload(e).Alias)
             Assert.True(h.Form.IsDisposed)
 
+            h.Show(e, TB("element.Alias"), Btn("Cancel"))
+            h.Ctl("element.Alias").Text = "not saved"
+            h.Click("Cancel")
+            Assert.True(h.Form.IsDisposed)
+            Assert.Equal("A3", Reload(e).Alias)
+
             h.Show(e, Btn("Detail"))
             h.Click("Detail")
             Assert.Equal(FG_Panel.PanelExitAction.CloseUpdateAndLaunchEA, h.Panel.MyDialogExitAction)
@@ -92,6 +98,12 @@ Public Class JobTests
             Assert.Equal("P-1", Reload(e).Alias)
             Assert.Equal("Approved", Reload(e).Status)
             Assert.Equal("False", Tag(e, "Flag"))
+
+            Dim c = h.Link(e, h.Add("Tank", "Class"))
+            c.Name = "feeds"
+            c.Update()
+            h.Show(c, TB("connector.Name"))
+            Assert.Equal("feeds", h.Ctl("connector.Name").Text)
         End Using
     End Sub
 

@@ -40,10 +40,10 @@ Public Class RuleTests
     Public Sub ScriptResultsZeroAndErrorsAreReportedAndTwoRebuildsThePanel()
         Using h As New Host
             Dim e = h.Add("Pump", "Class")
-            h.Show(e, JobTests.TB("element.Alias"),
+            h.Show(e, JobTests.TB("element.Alias"), JobTests.TB("element.Notes"),
                    New ButtonProperties With {.name = "zero", .DisplayText = "zero", .Action = "Run script", .Script = "JScriptfunction main() { return 0; }"},
                    New ButtonProperties With {.name = "fails", .DisplayText = "fails", .Action = "Run script", .Script = "JScriptfunction main() { return nothing.here; }"},
-                   New ButtonProperties With {.name = "two", .DisplayText = "two", .Action = "Run script", .Script = "JScriptfunction main() { return 2; }"})
+                   New ButtonProperties With {.name = "two", .DisplayText = "two", .Action = "Run script", .Script = "JScriptfunction main() { Element.Notes = 'by script'; Element.Update(); return 2; }"})
             h.AnswerMessage()
             h.Click("zero")
             h.AnswerMessage()
@@ -54,6 +54,7 @@ Public Class RuleTests
             h.Ctl("element.Alias").Text = "edited"
             h.Click("two")
             Assert.Equal("", h.Ctl("element.Alias").Text)
+            Assert.Equal("by script", h.Ctl("element.Notes").Text)
             Assert.Equal(2, h.Messages.Count)
         End Using
     End Sub

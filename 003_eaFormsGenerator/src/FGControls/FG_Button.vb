@@ -736,6 +736,7 @@ Namespace FGControls
             Try
                 ' handle the FG cancel button
                 ' close without any changes made
+                myPanel.SavedContentsOnButtonScript = True
                 myPanel.closePanelAndContainer()
             Catch ex As InvalidCastException
                 xeaLogger.reportException(ex.ToString)

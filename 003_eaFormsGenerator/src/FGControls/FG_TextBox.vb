@@ -97,7 +97,7 @@ Friend Class FG_TextBox
             If pCD.Datasource = "" And pCD.DefaultValue <> "" Then 'text is about to be entered and a starin value is proposed  - just print it
                 Me.Text = pCD.DefaultValue
             Else
-                ' Item types other than element and diagram leave the box empty.
+                ' Item types other than element and connector leave the box empty.
                 Select Case myPanel.EAItem.xeaType  'now the datasource  determins the value
                     Case xeaObject.xeaObjectType.ElementItemType
                         ' For this source, DefaultValue must hold a valid GUID; the box then shows

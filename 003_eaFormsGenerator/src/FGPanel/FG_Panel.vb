@@ -190,14 +190,16 @@ Public Class FG_Panel 'was FG_Dialog
                 Case xeaObjectType.xeaConnector
                     ' The cast throws when EAItemObject is not a connector, which abandons all
                     ' generation through the outer catch. The repository copy found by GUID then
-                    ' replaces the cast object.
+                    ' replaces the cast object, also in EAItem, which the controls read.
                     Connector = CType(EAItem.EAItemObject, EA.Connector)
                     Connector = EFCP.eaf_Repository.GetConnectorByGuid(EAItem.EAItemObject.ConnectorGUID)
+                    EAItem.EAItemObject = Connector
                 Case xeaObjectType.xeaElement
                     ' Same pattern for elements; the GUID lookup gives the repository's element
                     ' object.
                     Element = CType(EAItem.EAItemObject, EA.Element)
                     Element = EFCP.eaf_Repository.GetElementByGuid(EAItem.EAItemObject.ElementGUID)
+                    EAItem.EAItemObject = Element
                     ' LockedItem is only ever set True here; UnlockElementAndSave is what clears
                     ' it.
                     If Element.Locked Then LockedItem = True
@@ -409,6 +411,8 @@ Public Class FG_Panel 'was FG_Dialog
 
             If pClose Then
                 MyDialogExitAction = PanelExitAction.CloseAndUpdate
+                ' Closing without a save must not write the controls back when the handle goes.
+                If Not pSave Then SavedContentsOnButtonScript = True
                 ' This only raises CloseContainer; the host that handles the event does the
                 ' closing.
                 closePanelAndContainer()

@@ -27,7 +27,7 @@ Public Enum xeaObjectType
     etElement = Element : otElement = Element : xeaElement = Element : eaElement = Element
     eaFormElement = Element : XObjectTypeElement = Element : EAElClassifier = Element : ElementItemType = Element
     etConnector = Connector : xeaConnector = Connector : eaConnector = Connector : eaFormConnector = Connector
-    DiagramItemType = 5
+    DiagramItemType = Connector
 End Enum
 
 End Namespace
