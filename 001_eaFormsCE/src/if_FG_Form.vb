@@ -145,6 +145,7 @@ Partial Public Class FG_Form
 
             Margin = New System.Windows.Forms.Padding(0)
             AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+            ' The definition's sizes are pixels, as in the designer and in tabs, so no font scaling.
             AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
 
 

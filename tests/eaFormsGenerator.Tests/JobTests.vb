@@ -172,7 +172,34 @@ Public Class JobTests
             Assert.True(h.Form.IsDisposed)
             h.Show(child, Btn("Up to parent"))
             h.Click("Up to parent")
-            Assert.Equal({"form:Detail form", "item:System"}, h.Requests)
+
+            ' Next Package (relative): up to the ancestor package of one stereotype, then down to
+            ' the package of another, whose form (a Package form for it must exist) opens.
+            Dim area As EA.Package = h.Pkg.Packages.AddNew("Area", "")
+            area.Update()
+            Dim here As EA.Package = area.Packages.AddNew("Here", ""), there As EA.Package = area.Packages.AddNew("There", "")
+            here.Update()
+            there.Update()
+            For Each ps In {Tuple.Create(area, "area"), Tuple.Create(there, "target")}
+                Dim pe = ps.Item1.Element
+                pe.Stereotype = ps.Item2
+                pe.Update()
+            Next
+            Dim store = EFCP.RTFS
+            EFCP.RTFS = New FormStore.FS_FormStore(eaFormsOperatingModes.Modes.RunTime)
+            Dim fd As New FormDefinitions.FormDefinition With {.Name = "Target", .FormEAItemType = "Package", .isActive = True}
+            fd.Stereotypes.Add("target")
+            EFCP.RTFS.AddNewFD(fd)
+            Try
+                Dim relative = Btn("Next Package (relative)")
+                relative.TargetParentStereotype = "area"
+                relative.TargetChildStereotype = "target"
+                h.Show(here.Element, relative)
+                h.Click("Next Package (relative)")
+            Finally
+                EFCP.RTFS = store
+            End Try
+            Assert.Equal({"form:Detail form", "item:System", "item:There"}, h.Requests)
         End Using
     End Sub
 
@@ -304,9 +331,11 @@ Public Class JobTests
         Using h As New Host
             Dim e = h.Add("Pump", "Class")
             h.Add("Tank", "Class")
-            h.Show(e, LV("lvSQL", "SELECT ea_guid FROM t_object WHERE Name = 'Tank'"))
-            Assert.Equal({"Tank|"}, Host.Rows(h.Ctl("lvSQL")))
+            e.Attributes.AddNew("email", "String").Update()
+            h.Show(e, LV("lvSQL", "SELECT ea_guid FROM t_object WHERE Name = 'Tank' UNION ALL SELECT ea_guid FROM t_attribute"))
+            Assert.Equal({"Tank|", "email|"}, Host.Rows(h.Ctl("lvSQL")))
             Host.DoubleClickRow(h.Ctl("lvSQL"), 0)
+            Host.DoubleClickRow(h.Ctl("lvSQL"), 1)
             Assert.Equal({"item:Tank"}, h.Requests)
         End Using
     End Sub
@@ -324,8 +353,12 @@ Public Class JobTests
         Using h As New Host
             Dim e = h.Add("Pump", "Class")
             Dim motor = h.Add("Motor", "Class", e)
-            h.Show(e, Grid("Class"), Btn("Update"))
+            Dim def = Grid("Class")
+            def.x = 20
+            h.Show(e, def, Btn("Update"))
             Dim g = CType(h.Ctl("grid"), DataGridView)
+            Assert.Equal(New Point(20, 0), g.Location)
+            Assert.False(g.Columns(0).Visible)
             Assert.Equal("Motor", g.Rows(0).Cells("element.Name").Value)
             g.Rows(0).Cells("element.Alias").Value = "M1"
             g.Rows.Add(0, "Seal", "S1")

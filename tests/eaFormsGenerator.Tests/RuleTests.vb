@@ -78,7 +78,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub GridNewRowWithoutNameIsCreatedUnnamedAndDeleteRowRemovesTheElement()
+    Public Sub GridNewRowWithoutNameIsCreatedUnnamedAndDeleteRowRemovesTheElementOrAttribute()
         Using h As New Host
             Dim e = h.Add("Pump", "Class")
             Dim motor = h.Add("Motor", "Class", e)
@@ -94,6 +94,20 @@ Public Class RuleTests
             g.GetType().GetMethod("menuDeleteRow_Click", flags).Invoke(g, {New MenuItem("Delete row"), EventArgs.Empty})
             Assert.DoesNotContain("Motor", h.Repo.GetElementByID(e.ElementID).Elements.Cast(Of EA.Element).Select(Function(x) x.Name))
             Assert.DoesNotContain("Motor", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("element.Name").Value)))
+
+            ' A row of an attribute grid is the attribute, whatever element shares its ID.
+            e.Attributes.AddNew("speed", "int").Update()
+            e.Attributes.AddNew("email", "String").Update()
+            Dim elements = h.Repo.SQLQuery("SELECT ea_guid FROM t_object")
+            Dim attributes = JobTests.Grid("Attribute")
+            attributes.DGDefinition.columns(0).DataField = "attribute.Name"
+            h.Show(e, attributes)
+            g = CType(h.Ctl("grid"), DataGridView)
+            g.GetType().GetField("myDG", flags).SetValue(g, g)
+            g.GetType().GetField("myDGSelectedRow", flags).SetValue(g, g.Rows(1))
+            g.GetType().GetMethod("menuDeleteRow_Click", flags).Invoke(g, {New MenuItem("Delete row"), EventArgs.Empty})
+            Assert.Equal({"speed"}, h.Repo.GetElementByID(e.ElementID).Attributes.Cast(Of EA.Attribute).Select(Function(a) a.Name))
+            Assert.Equal(elements, h.Repo.SQLQuery("SELECT ea_guid FROM t_object"))
         End Using
     End Sub
 

@@ -117,6 +117,8 @@ Namespace FGControls
                             ' The button starts enabled only when a Package form exists for the
                             ' child stereotype in the form's MDG. A failed check also disables it.
                             Me.Enabled = checkValidRelativeNextPackage(myPanel._FD.MDG, pcp.TargetParentStereotype, pcp.TargetChildStereotype)
+                            Me.myTargetParentStereotype = pcp.TargetParentStereotype
+                            Me.myTargetChildStereotype = pcp.TargetChildStereotype
 
                         Case "Next Package", "Save and Next Package"
                             ' Set the next package as it is needed later by "check" routines

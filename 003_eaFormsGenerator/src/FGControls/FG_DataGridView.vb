@@ -235,9 +235,8 @@ Namespace FGControls
                     ' attribute ID that every save, delete and open action reads, and 0 or empty
                     ' means the row is not stored yet. Every other grid column sits at its
                     ' definition index plus one.
-                    Columns(0).Width = 0 ' Hide the element ID column
                     Columns(0).ReadOnly = True
-                    Columns(0).Visible = False
+                    Columns(0).Visible = False ' Hide the element ID column
 
                     Me.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
                     Me.Location = New Point(pCD.x, pCD.y)
@@ -723,7 +722,8 @@ Namespace FGControls
                 ' The ID is read again because the save or the creation above may have written a
                 ' new one into column 0.
                 itemID = CInt(CurrentRow.Cells(0).Value)
-                If itemID > 0 Then
+                ' An attribute grid's ID is an attribute's, so no element opens.
+                If itemID > 0 And myDGTriplet.ElementType <> "Attribute" Then
                     Dim myElement As Element = Nothing
                     myElement = EFCP.eaf_Repository.GetElementByID(itemID)
 
@@ -774,7 +774,16 @@ Namespace FGControls
                     If Not (myDG Is Nothing) Then
                         If Not (myDG.Rows Is Nothing) Then
                             Dim rowID As Integer = CInt(myDGSelectedRow.Cells.Item("elementID").Value())
-                            If rowID > 0 Then
+                            If rowID > 0 And myDGTriplet.ElementType = "Attribute" Then
+                                ' An attribute row holds an attribute's ID, so that attribute of
+                                ' the panel element is deleted.
+                                For i As Short = 0 To CShort(myPanel.Element.Attributes.Count - 1)
+                                    If CType(myPanel.Element.Attributes.GetAt(i), EA.Attribute).AttributeID = rowID Then
+                                        myPanel.Element.Attributes.DeleteAt(i, True)
+                                        Exit For
+                                    End If
+                                Next
+                            ElseIf rowID > 0 Then
                                 Dim myElement As Element = EFCP.eaf_Repository.GetElementByID(rowID)
                                 If Not (myElement Is Nothing) Then
                                     If Not (xeaElement.deleteElement(EFCP.eaf_Repository, myElement)) Then xeaLogger.write("Failed to delete element in Datagrid, element name = " + myElement.Name, xeaLogger.XEALogLevel.XEALogOff, "")
@@ -1111,8 +1120,8 @@ Namespace FGControls
                     totalWidthAllButLast += Me.Columns(colCount).Width
                 Next
                 Me.Columns(numColumns - 1).Width = Me.Width - totalWidthAllButLast
-                ' Column 0 is pinned back to zero width.
-                Me.Columns(0).Width = 0
+                ' Column 0 is kept hidden.
+                Me.Columns(0).Visible = False
                 lastDGwidth = Me.Width
             Catch ex As Exception
                 xeaLogger.reportException(ex.ToString, "")
@@ -1150,7 +1159,7 @@ Namespace FGControls
                 ' The last column takes the rest, floored at 0.
                 If newWidth < 0 Then newWidth = 0
                 Me.Columns(numColumns - 1).Width = newWidth
-                Me.Columns(0).Width = 0
+                Me.Columns(0).Visible = False
                 lastDGwidth = Me.Width
                 ' Reloading re-cuts the ellipsis text of read-only grids to the new widths.
                 Me.refreshControl()

@@ -325,8 +325,7 @@ Friend Class FG_TextBox
             mnuContextMenu.MenuItems.Clear()
             mnuContextMenu.MenuItems.Add(openWindowsProg)
             If defaultProgram <> "" Then
-                defaultProgram = Path.GetFileNameWithoutExtension(defaultProgram)
-                Dim OpenWithMyProg As New MenuItem("&Open with " & defaultProgram)
+                Dim OpenWithMyProg As New MenuItem("&Open with " & Path.GetFileNameWithoutExtension(defaultProgram))
                 OpenWithMyProg.Enabled = True
                 mnuContextMenu.MenuItems.Add((OpenWithMyProg))
                 AddHandler OpenWithMyProg.Click, AddressOf RunProgram

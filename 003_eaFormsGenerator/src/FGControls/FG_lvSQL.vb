@@ -251,15 +251,15 @@ Namespace FGControls
         Public Overloads Sub ListViewDoubleClickEvents(ByVal sender As System.Object, ByVal e As System.EventArgs)
             Try
                 Dim RowSubItems As Object = sender.Items(sender.selectedindices.item(0)).subitems
-                ' The first column holds the ID from the row's own table, and it is looked up here
-                ' as an element ID.
+                ' The first column holds the ID from the row's own table. Only element and package
+                ' rows, whose type column holds an element type, are looked up as an element ID.
                 Dim RowItem As String = RowSubItems.item(0).text
                 Dim objType As String = RowSubItems.item(1).text
 
 
                 Dim eaElement As EA.Element = EFCP.eaf_Repository.GetElementByID(RowItem)
                 ' When no element has that ID, no form opens.
-                If Not (eaElement Is Nothing) Then
+                If Not (eaElement Is Nothing) And objType <> "Attribute" And objType <> "Operation" And Not objType.StartsWith("Connector: ") Then
 
 
                     myPanel.openNextElementFormByEAItem(New velriNex.xeaObject.xeaElement(eaElement), CType(-1, FGPanel.FG_Panel.PanelType), False)

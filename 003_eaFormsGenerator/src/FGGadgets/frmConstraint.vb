@@ -23,9 +23,8 @@ Friend Class frmConstraint
             myRepository = eaFormslibrary.EFCP.eaf_Repository
 
             ' Notes are converted from the repository's format to RTF for the editor; saving
-            ' converts back. A missing constraint throws here and is logged, leaving the editor
-            ' empty.
-            RtbEditor.rtb.Rtf = VelriNex.util.TextConversion.convertEA2RTF(eaFormslibrary.EFCP.eaf_Repository, myConstraint.Notes)
+            ' converts back. Without a constraint (adding one) the editor starts empty.
+            If myConstraint IsNot Nothing Then RtbEditor.rtb.Rtf = VelriNex.util.TextConversion.convertEA2RTF(eaFormslibrary.EFCP.eaf_Repository, myConstraint.Notes)
         Catch ex As Exception
             xeaLogger.reportException(ex.ToString)
         End Try
