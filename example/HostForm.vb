@@ -25,6 +25,7 @@ Public Class HostForm
     Private ReadOnly split As New SplitContainer With {.Dock = DockStyle.Fill}
     Private diagramPage As TabPage
     Private diagram As EA.Diagram
+    Private ReadOnly lines As New List(Of Tuple(Of Point, Point))
 
     Public Sub New(modelFile As String)
         Text = "eaForms example host - " & modelFile
@@ -34,6 +35,7 @@ Public Class HostForm
         If isNew Then MakeSample()
         AddHandler repo.TabAdded, AddressOf ShowTab
         AddHandler repo.TabRemoved, Sub(name) tabs.TabPages.RemoveByKey(name)
+        AddHandler repo.Advised, AddressOf Advised
         repo.ConstructPicker = AddressOf PickConstruct
 
         split.Panel1.Controls.Add(tree)
@@ -180,7 +182,8 @@ Public Class HostForm
         Dim ot As EA.ObjectType
         Dim guid = ItemGuid(item, ot)
         repo.SetContext(item, ot)
-        If TypeOf item Is EA.Package Then repo.SetTreeSelectedPackage(item)
+        ' The tree's package is the selected package or the one holding the selected item.
+        If tree.SelectedNode?.Tag Is item Then repo.SetTreeSelectedPackage(SelectedPackage())
         addIn.EA_OnContextItemChanged(repo, guid, ot)
     End Sub
 
@@ -191,6 +194,14 @@ Public Class HostForm
         Dim ot As EA.ObjectType
         Dim guid = ItemGuid(item, ot)
         If addIn.EA_OnContextItemDoubleClicked(repo, guid, ot) Then LoadTree()
+    End Sub
+
+    ' The add-in asks the host to show an item in the tree, or to bring its views up to date: the
+    ' tree is read again (keeping the selection) and the open diagram redrawn.
+    Private Sub Advised(name As String, arg As Object)
+        Dim ot As EA.ObjectType
+        LoadTree(If(name = "ShowInProjectView", ItemGuid(arg, ot), Nothing))
+        If diagram IsNot Nothing Then DrawDiagram()
     End Sub
 
     Private Function SelectedPackage() As EA.Package
@@ -293,8 +304,23 @@ Public Class HostForm
                                                              diagramPage.ContextMenuStrip.Items.Clear()
                                                              AddInMenu(diagramPage.ContextMenuStrip.Items, "Diagram")
                                                          End Sub
+        AddHandler diagramPage.Paint, Sub(s, e) lines.ForEach(Sub(l) e.Graphics.DrawLine(Pens.Blue, l.Item1, l.Item2))
+        DrawDiagram()
+        AddHandler diagramPage.MouseDown, Sub() SelectItem(diagram)
+        tabs.TabPages.Add(diagramPage)
+        tabs.SelectedTab = diagramPage
+        repo.SetCurrentDiagram(d)
+        addIn.EA_OnPostOpenDiagram(repo, d.DiagramID)
+    End Sub
+
+    ' Draws the open diagram as the model holds it now.
+    Private Sub DrawDiagram()
+        For Each c In diagramPage.Controls.Cast(Of Control).ToList()
+            c.Dispose()
+        Next
+        lines.Clear()
         Dim boxes As New Dictionary(Of Integer, Label)
-        For Each o As EA.DiagramObject In d.DiagramObjects
+        For Each o As EA.DiagramObject In repo.GetDiagramByID(diagram.DiagramID).DiagramObjects
             Dim el = repo.GetElementByID(o.ElementID)
             Dim box As New Label With {.Text = "«" & el.Type & "»" & vbNewLine & el.Name, .BorderStyle = BorderStyle.FixedSingle, .TextAlign = ContentAlignment.MiddleCenter,
                                        .BackColor = Color.LightYellow, .Bounds = New Rectangle(o.left, -o.top, o.right - o.left, o.top - o.bottom)}
@@ -306,17 +332,13 @@ Public Class HostForm
                 If c.ClientID = id AndAlso boxes.ContainsKey(c.SupplierID) Then
                     Dim a = boxes(id).Bounds, b = boxes(c.SupplierID).Bounds
                     Dim from As New Point(a.X + a.Width \ 2, a.Y + a.Height \ 2), [to] As New Point(b.X + b.Width \ 2, b.Y + b.Height \ 2)
-                    AddHandler diagramPage.Paint, Sub(s, e) e.Graphics.DrawLine(Pens.Blue, from, [to])
+                    lines.Add(Tuple.Create(from, [to]))
                     DiagramItem(New Label With {.Text = c.Type, .ForeColor = Color.Blue, .TextAlign = ContentAlignment.MiddleCenter,
                                                 .Bounds = New Rectangle((from.X + [to].X) \ 2 - 50, (from.Y + [to].Y) \ 2 - 18, 100, 16)}, c)
                 End If
             Next
         Next
-        AddHandler diagramPage.MouseDown, Sub() SelectItem(diagram)
-        tabs.TabPages.Add(diagramPage)
-        tabs.SelectedTab = diagramPage
-        repo.SetCurrentDiagram(d)
-        addIn.EA_OnPostOpenDiagram(repo, d.DiagramID)
+        diagramPage.Invalidate()
     End Sub
 
     Private Sub DiagramItem(ctl As Label, item As Object)

@@ -17,8 +17,10 @@ Friend Class UserProvidedForms
             Dim HelpDir As String = HelpHelper.geteaFormsInstalledPath()
             Dim path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
             ' CodeBase is a URI, and GetDirectoryName leaves it as "file:\C:\AddIns", so the
-            ' six-character prefix is cut off to give "C:\AddIns".
+            ' six-character prefix is cut off to give "C:\AddIns". Under Mono it reads
+            ' "file:/opt/AddIns", where only "file:" goes.
             If Left(path, 6) = "file:\" Then path = Right(path, Len(path) - 6)
+            If Left(path, 6) = "file:/" Then path = Right(path, Len(path) - 5)
             DLLFile = path & "\" & "frmDLL.dll"
             ' A missing library is not an error: the feature stays off and nothing is logged.
             If Not FileFunctions.checkFileExist(DLLFile) Then Return False

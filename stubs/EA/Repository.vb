@@ -211,6 +211,12 @@ Namespace EA
         Public Event TabAdded(name As String, ctl As Control)
         ''' <summary>Raised by RemoveTab before the control is disposed.</summary>
         Public Event TabRemoved(name As String)
+        ''' <summary>
+        ''' Raised by the calls that ask the host to bring its views up to date (AdviseElementChange,
+        ''' AdviseConnectorChange, ReloadDiagram, RefreshOpenDiagrams) or to show an item in its
+        ''' tree (ShowInProjectView): the call's name and its argument.
+        ''' </summary>
+        Public Event Advised(name As String, arg As Object)
 
         ''' <summary>Sets the item the user selected; the type is read from the item when not given.</summary>
         Public Sub SetContext(item As Object, Optional type As ObjectType = ObjectType.otNone)
@@ -458,9 +464,11 @@ Namespace EA
 
         Public Sub AdviseConnectorChange(ConnectorID As Integer) Implements EA.Repository.AdviseConnectorChange
             Calls.Add("AdviseConnectorChange " & ConnectorID)
+            RaiseEvent Advised("AdviseConnectorChange", ConnectorID)
         End Sub
         Public Sub AdviseElementChange(ObjectID As Integer) Implements EA.Repository.AdviseElementChange
             Calls.Add("AdviseElementChange " & ObjectID)
+            RaiseEvent Advised("AdviseElementChange", ObjectID)
         End Sub
         Public Function ActivateDiagram(DiagramID As Integer) As Boolean Implements EA.Repository.ActivateDiagram
             Calls.Add("ActivateDiagram " & DiagramID)
@@ -475,12 +483,15 @@ Namespace EA
         End Sub
         Public Sub ReloadDiagram(DiagramID As Integer) Implements EA.Repository.ReloadDiagram
             Calls.Add("ReloadDiagram " & DiagramID)
+            RaiseEvent Advised("ReloadDiagram", DiagramID)
         End Sub
         Public Sub RefreshOpenDiagrams(FullReload As Boolean) Implements EA.Repository.RefreshOpenDiagrams
             Calls.Add("RefreshOpenDiagrams " & FullReload)
+            RaiseEvent Advised("RefreshOpenDiagrams", FullReload)
         End Sub
         Public Sub ShowInProjectView(Obj As Object) Implements EA.Repository.ShowInProjectView
             Calls.Add("ShowInProjectView")
+            RaiseEvent Advised("ShowInProjectView", Obj)
         End Sub
         Public Function ShowAddinWindow(WindowName As String) As Boolean Implements EA.Repository.ShowAddinWindow
             Calls.Add("ShowAddinWindow " & WindowName)

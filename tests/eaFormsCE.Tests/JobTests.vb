@@ -101,19 +101,14 @@ Public Class JobTests
 
     <Fact>
     Public Sub A6_UserProvidedFormIsShownForItsTypeAndStereotype()
-        ' The add-in looks for "<folder>\frmDLL.dll", the folder read from a "file:\C:\..." code base.
-        ' Under Mono the code base reads "file:/..." and the backslash stays, so that path is
-        ' relative and names a file "net48\frmDLL.dll": a copy is put there for the check.
-        Dim dir = TempDir(), cwd = Environment.CurrentDirectory
+        ' The user puts the library beside the add-in assembly; the test takes it from its build.
         Dim bin = Path.GetDirectoryName(GetType(eaFormsCE.eaForms).Assembly.Location)
-        Dim mirror = dir & "/file:" & Path.GetDirectoryName(bin)
-        Directory.CreateDirectory(mirror)
-        Process.Start("cp", String.Format("""{0}/frmDLL.dll"" ""{1}/{2}\frmDLL.dll""", bin, mirror, Path.GetFileName(bin))).WaitForExit()
-        Environment.CurrentDirectory = dir
+        Dim dll = Path.Combine(bin, "frmDLL.dll")
+        File.Copy(Path.Combine(bin, "..", "..", "..", "frmDLL", "bin", Path.GetFileName(Path.GetDirectoryName(bin)), "net48", "frmDLL.dll"), dll, True)
         Try
             ConnectWithClassForm()
         Finally
-            Environment.CurrentDirectory = cwd
+            File.Delete(dll)
         End Try
         Assert.True(S.UserProvidedFormsEnabled)
         Dim special As Element = Pkg.Elements.AddNew("Special", "Class")
@@ -237,6 +232,34 @@ Public Class JobTests
             End Using
         Finally
             GetType(eaFormsDesigner.FormDesigner).GetEvent("ViewExampleForm").RemoveEventHandler(Nothing, preview)
+            designer.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub E4_WithTheWarningUntickedInSettingsTheFormManagerDeletesWithoutAsking()
+        ConnectWithClassForm()
+        Click(Nothing, "MainMenu", "Settings", Sub(f)
+                                                   Find(Of CheckBox)(f, "cbWarnBeforeFormDelete").Checked = False
+                                                   Press(f, "btOK")
+                                               End Sub)
+        S.RunTimeMode = False
+        EFCP.DesignerFSFilename = Path.Combine(TempDir(), "designer.xml")
+        Click(Order, "MainMenu", "Open Form Designer", AddressOf CloseIt)
+        Dim designer = Application.OpenForms.OfType(Of eaFormsDesigner.FormDesigner)().Single()
+        Dim fd = ClassForm()
+        EFCP.FBFS.AddNewFD(fd)
+        EFCP.eaf_FD = fd
+        Try
+            Using d As New Dialogs(AddressOf Yes)
+                Dim manager = designer.Controls(0)
+                manager.GetType().GetMethod("DeleteForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(manager, {Nothing, EventArgs.Empty})
+                Assert.Empty(d.Seen)
+            End Using
+            Assert.DoesNotContain(fd, EFCP.FBFS.FDs)
+        Finally
+            S.WarnBeforeFormDelete = True
+            eaFormsDesigner.FormDesigner.WarnBeforeDelete = True
             designer.Close()
         End Try
     End Sub

@@ -53,6 +53,7 @@ Friend Class frmSettings
             My.Settings.ConfigurationFile = tbConfigurationFile.Text
             My.Settings.Save()
             eaForms.DebugWrite = My.Settings.DebugWrite
+            eaFormsDesigner.FormDesigner.WarnBeforeDelete = My.Settings.WarnBeforeFormDelete
         Catch ex As Exception
             xeaLogger.reportException("Settings save exception", ex.ToString)
         End Try
