@@ -1120,8 +1120,6 @@ Namespace FGControls
                     totalWidthAllButLast += Me.Columns(colCount).Width
                 Next
                 Me.Columns(numColumns - 1).Width = Me.Width - totalWidthAllButLast
-                ' Column 0 is kept hidden.
-                Me.Columns(0).Visible = False
                 lastDGwidth = Me.Width
             Catch ex As Exception
                 xeaLogger.reportException(ex.ToString, "")
@@ -1159,7 +1157,6 @@ Namespace FGControls
                 ' The last column takes the rest, floored at 0.
                 If newWidth < 0 Then newWidth = 0
                 Me.Columns(numColumns - 1).Width = newWidth
-                Me.Columns(0).Visible = False
                 lastDGwidth = Me.Width
                 ' Reloading re-cuts the ellipsis text of read-only grids to the new widths.
                 Me.refreshControl()
