@@ -40,8 +40,10 @@ Public Class JobTests
             e.Notes = "Moves water"
             e.Update()
             h.Show(e, New LabelProperties With {.name = "lb", .DisplayText = "Hello"}, TB("element.Name"),
-                   New RichTextBoxProperties With {.name = "rt", .Datasource = "element.Notes"}, LV("lvAttributes"))
-            Assert.Equal(4, h.Panel.Controls.Count)
+                   New RichTextBoxProperties With {.name = "rt", .Datasource = "element.Notes"}, LV("lvAttributes"),
+                   New TextBoxProperties With {.name = "nt", .Datasource = "element.Notes", .width = 200, .height = 60})
+            Assert.Equal(5, h.Panel.Controls.Count)
+            Assert.Equal(60, h.Ctl("nt").Height)
             Assert.Equal("Hello", h.Ctl("lb").Text)
             Assert.Equal("Pump", h.Ctl("element.Name").Text)
             Assert.Equal("Moves water", h.Ctl("rt").Controls(0).Text.Trim())

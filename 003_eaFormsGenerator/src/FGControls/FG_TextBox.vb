@@ -59,6 +59,7 @@ Friend Class FG_TextBox
 
             Me.AutoSize = pCD.autosize
 
+            Me.Multiline = True
             Me.Location = New Point(pCD.x, pCD.y)
             Me.Size = New Size(pCD.width, pCD.height)
             Me.Size = CheckMinSize(Me.Size)
@@ -81,7 +82,6 @@ Friend Class FG_TextBox
             Me.Enabled = pCD.enabled
             Me.Font = pCD.Font
             Me.ForeColor = Color.FromArgb(255, pCD.ForeColor)
-            Me.Multiline = True
             Me.TabIndex = pCD.taborder
             Me.ReadOnly = pCD.isReadOnly
             Me.ReadOnly = myPanel.LockedItem
