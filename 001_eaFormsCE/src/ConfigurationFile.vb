@@ -8,6 +8,7 @@ Friend Class ConfigurationFile
     Private UserSettings As New ArrayList
     Private FDFileName As String = ""
     Const cHttp As String = "http://"
+    Const cHttps As String = "https://"
     Private myWebClient As System.Net.WebClient
 #End Region
 
@@ -122,7 +123,7 @@ Friend Class ConfigurationFile
 
     Private Function getDateStamp() As UInt32
         Try
-            Dim dstr As String = DateTime.Now.ToString("yyyyMMddhh")
+            Dim dstr As String = DateTime.Now.ToString("yyyyMMddHH")
 
             Dim rval As UInt32 = Convert.ToUInt32(dstr)
             Return rval
@@ -136,7 +137,7 @@ Friend Class ConfigurationFile
         Dim cfglist As New ArrayList
         Try
 
-            If Strings.Left(ConfigurationFileName, Len(cHttp)) = cHttp Then
+            If Strings.Left(ConfigurationFileName, Len(cHttp)) = cHttp OrElse Strings.Left(ConfigurationFileName, Len(cHttps)) = cHttps Then
                 Dim apdata As String = System.Environment.GetFolderPath(
                 Environment.SpecialFolder.ApplicationData)
 
@@ -203,12 +204,12 @@ Friend Class ConfigurationFile
 
                     lRetFilename = directoryData & shortfile
 
-                    If Strings.Left(str, Len(cHttp)) = cHttp Then
+                    If Strings.Left(str, Len(cHttp)) = cHttp OrElse Strings.Left(str, Len(cHttps)) = cHttps Then
                         'download from remote location
                         Dim downloadClient As New System.Net.WebClient()
-
+                        Dim BackupFileName As String = ""
                         If System.IO.File.Exists(lRetFilename) Then
-                            Dim BackupFileName As String = directoryData & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & shortfile
+                            BackupFileName = directoryData & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & shortfile
                             BackupFileName = System.IO.Path.ChangeExtension(BackupFileName, ".bak")
                             System.IO.File.Move(lRetFilename, BackupFileName)
                         End If
@@ -220,6 +221,9 @@ Friend Class ConfigurationFile
                             myWebClient.DownloadFile(str, lRetFilename)
                         Catch ex As Exception
                             xea.xeaLogger.reportApplicationError("Failed to copy MDG file " & str & " please check configuration file", "")
+                            If BackupFileName <> "" AndAlso System.IO.File.Exists(lRetFilename) = False Then
+                                System.IO.File.Move(BackupFileName, lRetFilename)
+                            End If
                             Continue For
                         End Try
 
@@ -241,7 +245,7 @@ Friend Class ConfigurationFile
 
                                 System.IO.File.Copy(lRetFilename, BackupFileName)
                                 System.IO.File.Copy(str, lRetFilename, True)
-                            Catch err As FieldAccessException
+                            Catch err As IOException
 
                                 xea.xeaLogger.reportException("Backup file with same name exists - not updated", "")
                             End Try
@@ -249,7 +253,7 @@ Friend Class ConfigurationFile
                         Else
                             Try
                                 System.IO.File.Copy(str, lRetFilename, True)
-                            Catch err As FieldAccessException
+                            Catch err As IOException
 
                                 xea.xeaLogger.reportException("Backup file with same name exists - not updated", "")
 
@@ -437,7 +441,7 @@ Friend Class ConfigurationFile
 
                 ' Get the form definition file and save it to the AppData - defined location
 
-                If Strings.Left(FDFileName, Len(cHttp)) = cHttp Then
+                If Strings.Left(FDFileName, Len(cHttp)) = cHttp OrElse Strings.Left(FDFileName, Len(cHttps)) = cHttps Then
                     'download from remote location
                     Dim BackupFileName As String = ""
                     If System.IO.File.Exists(lRetFilename) Then
@@ -452,6 +456,9 @@ Friend Class ConfigurationFile
                         myWebClient.DownloadFile(FDFileName, lRetFilename)
                     Catch ex As Exception
                         xea.xeaLogger.reportApplicationError("Failed to copy Form Definition file " & FDFileName & " please check configuration file", "")
+                        If BackupFileName <> "" AndAlso System.IO.File.Exists(lRetFilename) = False Then
+                            System.IO.File.Copy(BackupFileName, lRetFilename)
+                        End If
                         Exit Sub
                     End Try
                     If System.IO.File.Exists(lRetFilename) = False Then
@@ -475,7 +482,7 @@ Friend Class ConfigurationFile
                         System.IO.File.Copy(FDFileName, lRetFilename)
                     End If
                 End If
-                eaFormslibrary.EFCP.RTFSFilename = FDFileName
+                eaFormslibrary.EFCP.RTFSFilename = lRetFilename
                 xea.xeaLogger.write("Configuration file information  - Form definition filename set to : " & lRetFilename, xea.xeaLogger.XEALogLevel.Info, "")
             End If
         Catch ex As FileNotFoundException

@@ -60,11 +60,20 @@ Public Class JobTests
         S.ConfigurationFile = ""
         Assert.True(S.TabAsDefaultPresentation)
         Assert.False(S.EnableGeneric)
-        Assert.Equal(fdFile, EFCP.RTFSFilename)
         Dim copy = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "DorviBex", "eaForms", Path.GetFileName(fdFile))
+        Assert.Equal(copy, EFCP.RTFSFilename.Replace("\"c, Path.DirectorySeparatorChar))
         Assert.True(File.Exists(copy))
-        File.Delete(copy)
-        Assert.Equal(CUInt(Date.Now.ToString("yyyyMMddhh")), S.LastConfigurationFileDate)
+        Assert.Equal(CUInt(Date.Now.ToString("yyyyMMddHH")), S.LastConfigurationFileDate)
+        ' A download that fails leaves the files already installed in place.
+        Dim mdg = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sparx Systems", "EA", "MDGTechnologies", "eaFormsTest.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(mdg)) : File.WriteAllText(mdg, "<MDG/>")
+        File.WriteAllLines(cfg, {"DATE{2000010100}", "FD{http://localhost:1/" & Path.GetFileName(fdFile) & "}", "MDG{http://localhost:1/eaFormsTest.xml}"})
+        S.ConfigurationFile = cfg : S.LastConfigurationFileDate = 0
+        Connect()
+        S.ConfigurationFile = ""
+        Assert.True(File.Exists(copy))
+        Assert.True(File.Exists(mdg))
+        File.Delete(copy) : File.Delete(mdg)
         S.TabAsDefaultPresentation = False : S.EnableGeneric = True
     End Sub
 

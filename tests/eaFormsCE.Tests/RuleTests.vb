@@ -127,7 +127,7 @@ Public Class RuleTests
         Connect()
         S.ConfigurationFile = ""
         Assert.True(S.InterceptComposites)
-        Assert.Equal(CUInt(Date.Now.ToString("yyyyMMddhh")), S.LastConfigurationFileDate)
+        Assert.Equal(CUInt(Date.Now.ToString("yyyyMMddHH")), S.LastConfigurationFileDate)
         S.InterceptComposites = False
     End Sub
 
