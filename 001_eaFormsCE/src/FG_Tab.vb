@@ -199,7 +199,7 @@ Public Class FG_Tab
 
             ' Registering the item here is what makes later opens of the same EAID read-only. The
             ' DisposePanelID handler is wired to RemovePanelID.
-            FG_Controller.AddPanel(pTabControl.FGTC_Panel.PID, pEAItem.EAID, FG_PanelInfo.PanelContainer.Form)
+            FG_Controller.AddPanel(pTabControl.FGTC_Panel.PID, pEAItem.EAID, FG_PanelInfo.PanelContainer.Tab)
 
             Return (True)
 
