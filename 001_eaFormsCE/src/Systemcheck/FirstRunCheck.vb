@@ -163,7 +163,7 @@ Module FirstRunCheck
             Return True
         Catch ex As Exception
             ' This is reached only when a write outside the inner Try blocks throws.
-            xeaLogger.reportException("", ex.ToString)
+            xeaLogger.reportException(ex.ToString, "")
         End Try
         xeaLogger.write("First Run Check failed !!!!!!!", 0, "")
         Return False
