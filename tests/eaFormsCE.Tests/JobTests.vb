@@ -372,12 +372,18 @@ Public Class JobTests
     <Fact>
     Public Sub D7_AboutBoxShowsTheVersionAndRunsTheSystemCheck()
         ConnectWithClassForm()
+        S.EnableToolTips = True : S.InterceptComposites = True : S.Save()
         Dim version = "", machine = ""
         Click(Nothing, "MainMenu", "About eaForms",
               Sub(f)
-                  If f.Name = "frmSystemCheck" Then
+                  If TypeOf f Is VelriNex.eafMsgBox Then
+                      Yes(f)
+                  ElseIf f.Name = "frmSystemCheck" Then
                       machine = Find(Of TextBox)(f, "tbMachine").Text
-                      CloseIt(f)
+                      f.BeginInvoke(New Action(Sub()
+                                                   Find(Of Button)(f, "btResetALL").PerformClick()
+                                                   f.Close()
+                                               End Sub))
                   Else
                       version = Find(Of Label)(f, "lblVersion").Text
                       f.BeginInvoke(New Action(Sub()
@@ -388,6 +394,11 @@ Public Class JobTests
               End Sub)
         Assert.StartsWith("eaForms Community Edition ", version)
         Assert.Equal("Machine Name = " & Environment.MachineName, machine)
+        ' Reset All reaches the saved settings.
+        S.Reload()
+        Assert.False(S.EnableToolTips)
+        Assert.False(S.InterceptComposites)
+        S.FirstRun = False : S.Save()
     End Sub
 
 End Class

@@ -305,8 +305,8 @@ Partial Friend Class frmSystemCheck
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCopyImage2Clipboard.Click
-        Dim gfx As System.Drawing.Graphics
-        Dim dform As Bitmap
+        Dim gfx As System.Drawing.Graphics = Nothing
+        Dim dform As Bitmap = Nothing
 
         Try
             gfx = Me.CreateGraphics()
@@ -320,6 +320,9 @@ Partial Friend Class frmSystemCheck
         Catch ex As Exception
             Dim errormsg As String = "Copy to clipboard exception = " & ex.ToString
             xeaLogger.reportException(errormsg)
+        Finally
+            If dform IsNot Nothing Then dform.Dispose()
+            If gfx IsNot Nothing Then gfx.Dispose()
         End Try
     End Sub
 
@@ -536,11 +539,12 @@ Partial Friend Class frmSystemCheck
                 My.Settings.RunTimeMode = False
                 My.Settings.Save()
 
-                ' These three are set after the last Save in this handler. They reach disk only
-                ' when settings are saved again.
+                ' These three are set after the first Save in this block and are saved straight
+                ' after.
                 My.Settings.OnlyUseEnabledMDGs = False
                 My.Settings.EnableToolTips = False
                 My.Settings.InterceptComposites = False
+                My.Settings.Save()
             Catch ex As Exception
                 Dim errormsg As String = "Reset application settings exception = " & ex.ToString
                 xeaLogger.reportException(errormsg)
