@@ -74,6 +74,7 @@ Friend Class UserProvidedForms
                                                             BindingFlags.CreateInstance, _
                                                             Nothing, params, Nothing, Nothing)
             computerModeDialog.ShowDialog()
+            computerModeDialog.Dispose()
             Return UserProvidedFormStatus.RequestCompeleted
         Catch ex As Exception
             xeaLogger.reportException(ex.ToString, "")
