@@ -907,7 +907,9 @@ Partial Public Class eaForms
                             attributeForm.ShowDialog()
                             ' The form's exit status tells EA whether the double-click was
                             ' handled.
-                            Return attributeForm.exitStatus
+                            Dim attributeExitStatus As Boolean = attributeForm.exitStatus
+                            attributeForm.Dispose()
+                            Return attributeExitStatus
                         Else
                             Return False
                         End If
@@ -927,7 +929,9 @@ Partial Public Class eaForms
                             eaFormslibrary.EFCP.lastElement = eaFormsElementforMethod
                             Dim methodform = New eaFormsGenerator.FGGadgets.frmMethod(eaFormsMethod, Repository, eaFormsElementforMethod, "Method for element: " + eaFormsElementforMethod.Name)
                             methodform.ShowDialog()
-                            Return methodform.exitStatus
+                            Dim methodExitStatus As Boolean = methodform.exitStatus
+                            methodform.Dispose()
+                            Return methodExitStatus
                         Else
                             Return False
                         End If
@@ -941,6 +945,7 @@ Partial Public Class eaForms
         Return False
     End Function
     Function processConfigurationFile(ByVal pRepository As EA.Repository) As Boolean
+        Dim configurationUsed As Boolean = False
         Try
             Dim currentConfigurationFile As ConfigurationFile = Nothing
             If My.Settings.ConfigurationFile <> "" Then 'check to see whether the configuration file setting is used
@@ -955,6 +960,7 @@ Partial Public Class eaForms
                         currentConfigurationFile.UpdateUserSettings()
                         My.Settings.LastConfigurationFileDate = currentConfigurationFile.newconfigDate
                         My.Settings.Save()
+                        configurationUsed = True
                     End If
 
                 Else
@@ -983,6 +989,7 @@ Partial Public Class eaForms
                             ' compares against the installation file's date.
                             My.Settings.LastConfigurationFileDate = currentConfigurationFile.newconfigDate
                             My.Settings.Save()
+                            configurationUsed = True
                         End If
                     End If
                 End If
@@ -996,7 +1003,7 @@ Partial Public Class eaForms
             xeaLogger.reportException(ex.ToString)
         End Try
 
-        Return False
+        Return configurationUsed
     End Function
     ''' <summary>
     ''' This name is looked up only in the installation directory, and only when no configuration
