@@ -36,9 +36,10 @@ Friend NotInheritable Class frmAboutBox
     Private Sub btSystemCheck_Click(sender As Object, e As EventArgs) Handles btSystemCheck.Click
         ' open a system check form
         Try
-            Dim scf As New eaFormsCE.Systemcheck.frmSystemCheck
-            ' Modal, so the about box waits until the check form is closed.
-            scf.ShowDialog()
+            Using scf As New eaFormsCE.Systemcheck.frmSystemCheck
+                ' Modal, so the about box waits until the check form is closed.
+                scf.ShowDialog()
+            End Using
         Catch ex As Exception
             xeaLogger.reportException("", ex.ToString)
         End Try
