@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports System.Collections.Generic
 Namespace eaFormsDialogs
 ''' <summary>
 ''' Dialog over configuredProgramsDictionary. Each list row is an extension in column 0 and its
@@ -7,6 +8,7 @@ Namespace eaFormsDialogs
 Friend Class frmConfigurePrograms
 
     Private mnuContextMenu As ContextMenu
+    Private deletedPrograms As New Dictionary(Of String, String)
 
     Private Sub lvConfiguredPrograms_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles lvConfiguredPrograms.MouseDown
         Try
@@ -36,8 +38,10 @@ Friend Class frmConfigurePrograms
     Private Sub addContextMenu()
         Try
 
+            Dim oldMenu As ContextMenu = Me.lvConfiguredPrograms.ContextMenu
             mnuContextMenu = New ContextMenu
             Me.lvConfiguredPrograms.ContextMenu = mnuContextMenu
+            If oldMenu IsNot Nothing Then oldMenu.Dispose()
 
             Dim contextEdit As MenuItem = New MenuItem("&Edit selected item")
             Dim contextDelete As MenuItem = New MenuItem("&Delete selected item")
@@ -75,13 +79,14 @@ Friend Class frmConfigurePrograms
                 mipe.application() = lvi.SubItems(1).Text
             End If
             mipe.ShowDialog()
+            mipe.Dispose()
         Catch ex As Exception
             PririLia.xeaLogger.reportException(ex.ToString, "")
         End Try
     End Sub
     ''' <summary>
-    ''' The entry leaves the shared dictionary at once. Cancel only closes the form, so it does not
-    ''' bring the entry back.
+    ''' The entry leaves the shared dictionary at once. Cancel puts the entry back before closing
+    ''' the form.
     ''' </summary>
     Private Sub DeleteSelectedItem()
         Try
@@ -89,6 +94,9 @@ Friend Class frmConfigurePrograms
             lvi = lvConfiguredPrograms.SelectedItems(0)
             ' The row is removed from the list even when its extension is not a dictionary key.
             If configuredProgramsDictionary.dictionaryConfiguredPrograms.ContainsKey(lvi.SubItems(0).Text) Then
+                If Not deletedPrograms.ContainsKey(lvi.SubItems(0).Text) Then
+                    deletedPrograms.Add(lvi.SubItems(0).Text, configuredProgramsDictionary.dictionaryConfiguredPrograms(lvi.SubItems(0).Text))
+                End If
                 configuredProgramsDictionary.dictionaryConfiguredPrograms.Remove(lvi.SubItems(0).Text)
             End If
             lvConfiguredPrograms.SelectedItems(0).Remove()
@@ -103,6 +111,7 @@ Friend Class frmConfigurePrograms
             Dim mipe As eaFormsCE.eaFormsDialogs.frmModifyProgramEntry
             mipe = New eaFormsCE.eaFormsDialogs.frmModifyProgramEntry(lvConfiguredPrograms, eaFormsCE.eaFormsDialogs.frmModifyProgramEntry.ProgramEntryAction.Add)
             mipe.ShowDialog()
+            mipe.Dispose()
         Catch ex As Exception
             PririLia.xeaLogger.reportException(ex.ToString, "")
         End Try
@@ -116,6 +125,12 @@ Friend Class frmConfigurePrograms
     End Sub
 
     Private Sub btCancelConfigurePrograms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelConfigurePrograms.Click
+        For Each deletedKVP As KeyValuePair(Of String, String) In deletedPrograms
+            If Not configuredProgramsDictionary.dictionaryConfiguredPrograms.ContainsKey(deletedKVP.Key) Then
+                configuredProgramsDictionary.dictionaryConfiguredPrograms.Add(deletedKVP.Key, deletedKVP.Value)
+            End If
+        Next
+        deletedPrograms.Clear()
         Me.Close()
     End Sub
     ''' <summary>
@@ -148,6 +163,7 @@ Friend Class frmConfigurePrograms
             ' Columns must exist before rows and subitems are added. The clear also stops a reload
             ' from duplicating rows.
             init_lv(Me.lvConfiguredPrograms)
+            deletedPrograms.Clear()
 
             For Each configuredProgramsKVP As KeyValuePair(Of String, String) In configuredProgramsDictionary.dictionaryConfiguredPrograms
 
