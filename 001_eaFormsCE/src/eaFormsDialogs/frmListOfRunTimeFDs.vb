@@ -186,60 +186,59 @@ Friend Class frmListOfRunTimeFDs
     Private Sub btSetRTFDFilename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSetRTFDFilename.Click
         Try
             ' this select a libary file name for form definitions
-            Dim ofd As OpenFileDialog = New OpenFileDialog
-            ofd.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-            ofd.FilterIndex = 1
-
-            If eaForms.OperatingMode = eaFormslibrary.eaFormsOperatingModes.Modes.CE Then
+            Using ofd As OpenFileDialog = New OpenFileDialog
+                ofd.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
                 ofd.FilterIndex = 1
-            End If
 
-            ofd.RestoreDirectory = True
-            ofd.Title = "Set Run Time Form Definitions library file"
-            ofd.FileName = EFCP.RTFSFilename
-            ofd.AddExtension = True
-            ofd.CheckFileExists = True
-            ofd.ValidateNames = True
-            ofd.AutoUpgradeEnabled = False
-            ofd.ShowDialog()
+                If eaForms.OperatingMode = eaFormslibrary.eaFormsOperatingModes.Modes.CE Then
+                    ofd.FilterIndex = 1
+                End If
 
-            ' FileName starts as the current file name, so it is also non-empty after Cancel. In
-            ' that case the current file is reloaded.
-            If ofd.FileName <> "" Then
+                ofd.RestoreDirectory = True
+                ofd.Title = "Set Run Time Form Definitions library file"
+                ofd.FileName = EFCP.RTFSFilename
+                ofd.AddExtension = True
+                ofd.CheckFileExists = True
+                ofd.ValidateNames = True
+                ofd.AutoUpgradeEnabled = False
+                If ofd.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
-                If FileFunctions.checkFileExist(ofd.FileName) Then
-                    tbUserRTFilename.Text = ofd.FileName
-                    EFCP.RTFSFilename = ofd.FileName
+                ' FileName starts as the current file name. After Cancel nothing is reloaded.
+                If ofd.FileName <> "" Then
 
-                    My.Settings.Save()
+                    If FileFunctions.checkFileExist(ofd.FileName) Then
+                        tbUserRTFilename.Text = ofd.FileName
+                        EFCP.RTFSFilename = ofd.FileName
 
-                    'load form definitions from file
-                    'clear out any in memory definitions
-                    EFCP.RTFS.clear()
-                    ' Definitions are cleared first, so the list holds only what this file loads.
-                    EFCP.RTFSFilename = EFCP.RTFS.LoadFDs(EFCP.RTFSFilename, False, "Load Run Time Form Definitions File", True)
+                        My.Settings.Save()
 
-                    If EFCP.AccessRTFilename <> "" Then
-                        ' if new file has been installed then refresh the list of the form definitions.
-                        Refreshlist()
+                        'load form definitions from file
+                        'clear out any in memory definitions
+                        EFCP.RTFS.clear()
+                        ' Definitions are cleared first, so the list holds only what this file loads.
+                        EFCP.RTFSFilename = EFCP.RTFS.LoadFDs(EFCP.RTFSFilename, False, "Load Run Time Form Definitions File", True)
+
+                        If EFCP.AccessRTFilename <> "" Then
+                            ' if new file has been installed then refresh the list of the form definitions.
+                            Refreshlist()
+                        Else
+                            xeaLogger.write("Failed to open run time FD file", PririLia.xeaLogger.XEALogLevel.MessagesMost, "")
+                        End If
                     Else
-                        xeaLogger.write("Failed to open run time FD file", PririLia.xeaLogger.XEALogLevel.MessagesMost, "")
+                        ' The box now holds a message rather than a path. RTFSFilename keeps its
+                        ' previous value.
+                        tbUserRTFilename.Text = "File does not exist - please select a suitable file"
                     End If
                 Else
-                    ' The box now holds a message rather than a path. RTFSFilename keeps its
-                    ' previous value.
-                    tbUserRTFilename.Text = "File does not exist - please select a suitable file"
+                    xeaLogger.write("Failed to open run time FD file", PririLia.xeaLogger.XEALogLevel.MessagesMost, "")
                 End If
-            Else
-                xeaLogger.write("Failed to open run time FD file", PririLia.xeaLogger.XEALogLevel.MessagesMost, "")
-            End If
 
-            ' if a new library has been selected, remove the indication that the default FD file is being used
-            If ofd.FileName <> "" Then
-                lbDefaultRTFDFilename.Visible = False
-            End If
+                ' if a new library has been selected, remove the indication that the default FD file is being used
+                If ofd.FileName <> "" Then
+                    lbDefaultRTFDFilename.Visible = False
+                End If
 
-            ofd.Dispose()
+            End Using
         Catch ex As Exception
             xeaLogger.reportException("List of form definitions - btSetRTFDFilename exception", ex.ToString)
         End Try
