@@ -157,4 +157,41 @@ Public Class RuleTests
         S.EnableGeneric = True
     End Sub
 
+    <Fact>
+    Public Sub ProgramsDialogEditsTheChosenRowAndCancelKeepsADeletedEntry()
+        ConnectWithClassForm()
+        Dim g = eaFormsCE.eaFormsDialogs.configuredProgramsDictionary.g
+        g.Clear() : g(".txt") = "a.exe" : g(".t") = "b.exe"
+        Dim rows As New List(Of String)
+        Dim rightClick = Sub(lv As ListView) GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        Click(Nothing, "MainMenu", "Settings",
+              Sub(f)
+                  Select Case f.Name
+                      Case "frmConfigurePrograms"
+                          f.BeginInvoke(New Action(Sub()
+                                                       Dim lv = Find(Of ListView)(f, "lvConfiguredPrograms")
+                                                       lv.Items(1).Selected = True
+                                                       rightClick(lv)
+                                                       lv.ContextMenu.MenuItems(0).PerformClick()
+                                                       rows.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "=" & i.SubItems(1).Text))
+                                                       lv.Items(1).Selected = False
+                                                       lv.Items(0).Selected = True
+                                                       rightClick(lv)
+                                                       lv.ContextMenu.MenuItems(1).PerformClick()
+                                                       Find(Of Button)(f, "btCancelConfigurePrograms").PerformClick()
+                                                   End Sub))
+                      Case "frmModifyProgramEntry"
+                          Find(Of TextBox)(f, "tbProgramName").Text = "c.exe"
+                          Press(f, "btSave")
+                      Case Else
+                          f.BeginInvoke(New Action(Sub()
+                                                       Find(Of Button)(f, "btConfigurePrograms").PerformClick()
+                                                       Find(Of Button)(f, "btCancel").PerformClick()
+                                                   End Sub))
+                  End Select
+              End Sub)
+        Assert.Equal({".txt=a.exe", ".t=c.exe"}, rows)
+        Assert.Equal("a.exe", g(".txt"))
+    End Sub
+
 End Class

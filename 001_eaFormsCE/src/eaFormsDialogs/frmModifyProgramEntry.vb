@@ -62,6 +62,9 @@ Friend Class frmModifyProgramEntry
 
             ' Removing an existing key first lets Save overwrite the mapping for that extension
             ' instead of adding it a second time.
+            If action = ProgramEntryAction.Modify AndAlso configuredProgramsDictionary.extensions.ContainsKey(extension) Then
+                configuredProgramsDictionary.extensions.Remove(extension)
+            End If
             If configuredProgramsDictionary.extensions.ContainsKey(tempkey) Then
                 configuredProgramsDictionary.extensions.Remove(tempkey)
             End If
@@ -69,16 +72,18 @@ Friend Class frmModifyProgramEntry
 
             ' Any action other than Modify, including None, takes the add path below.
             If action = ProgramEntryAction.Modify Then
-                Dim foundListViewItem As ListViewItem = myListView.FindItemWithText(tempkey)
+                Dim foundListViewItem As ListViewItem = myListView.FindItemWithText(extension, False, 0, False)
+                foundListViewItem.Text = tempkey
                 foundListViewItem.SubItems(1).Text = tempValue
             Else
-                Dim li As ListViewItem = myListView.FindItemWithText(tempkey)
+                Dim li As ListViewItem = Nothing
+                If myListView.Items.Count > 0 Then li = myListView.FindItemWithText(tempkey, False, 0, False)
                 ' A new row holds the extension in the first column and the program in the second.
                 If li Is Nothing Then
                     li = myListView.Items.Add(tempkey)
                     li.SubItems.Add(tempValue)
                 Else
-                    li.SubItems.Add(tempValue)
+                    li.SubItems(1).Text = tempValue
                 End If
 
             End If
