@@ -46,6 +46,7 @@ Partial Public Class FG_Form
                 Dim ea_elem As EA.Element = pEAItem.EAItemObject
                 Dim ggf As New eaFormsGenerator.frmGenericElement(EFCP.eaf_Repository, ea_elem)
                 ggf.ShowDialog()
+                ggf.Dispose()
                 Return True
             End If
 
@@ -83,6 +84,8 @@ Partial Public Class FG_Form
                     End Select
                 Catch ex As Exception
                     xeaLogger.reportException("Exception with generated form dialog", ex.ToString)
+                Finally
+                    newform.Dispose()
                 End Try
                 ' Also reached after an exception inside the dialog, because the inner Catch only
                 ' logs.
@@ -350,7 +353,7 @@ Friend Class FG_FormInfo
             Dim someForm As FG_Form = pForm
 
             'careful removed altered from object copy to object reference (the ByVal is important)
-            For ndx As Int32 = 0 To FG_Form.ActiveForms.Count - 1
+            For ndx As Int32 = FG_Form.ActiveForms.Count - 1 To 0 Step -1
                 Dim afi As FG_FormInfo = FG_Form.ActiveForms(ndx)
                 If afi._Handle = someForm.Handle Then
                     FG_Form.ActiveForms.RemoveAt(ndx)
