@@ -126,7 +126,9 @@ Partial Class MoveResizeControl
         Try
             'this is the board to the right of palette
             Dim myContextMenu As New ContextMenu()
+            Dim oldContextMenu As ContextMenu = myControl.ContextMenu
             myControl.ContextMenu = myContextMenu
+            If oldContextMenu IsNot Nothing Then oldContextMenu.Dispose()
             ' Tag is read late bound. A control without a Tag throws here, after the empty menu
             ' has been assigned, and no menu is shown.
             Dim myMenuItemInfo As New MenuItem("&Info - controlID = " &
@@ -362,9 +364,9 @@ Partial Class MoveResizeControl
             Dim lastControl As Control = lastSelectedControl
             If lastControl.Tag.isSelected Then
                 bottomAlign = lastControl.Location.Y + lastControl.Height
-                ' The bottom reference is capped at PanelWinY2, while each control is checked
+                ' The bottom reference is capped at panelHeight, and each control is checked
                 ' against 0 to panelHeight.
-                If bottomAlign > PanelWinY2 Then bottomAlign = PanelWinY2
+                If bottomAlign > panelHeight Then bottomAlign = panelHeight
             Else
                 Exit Sub
             End If
