@@ -81,6 +81,13 @@ Friend Class FB_Panel
 
     End Sub
 
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            RemoveHandler eaFormslibrary.ControlProperties.CD.RefreshControlFromCD, AddressOf DoRefreshOfControlFromCD
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     ' needed coz CD is shared...
     Sub DoRefreshOfControlFromCD(ByVal pControlID As Integer)
 
@@ -141,6 +148,9 @@ Friend Class FB_Panel
             End If
 
 
+            For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+                Me.Controls(i).Dispose()
+            Next
             Me.Controls.Clear() 'clear the screen , remove all controls
 
 
@@ -231,7 +241,7 @@ Friend Class FB_Panel
             Next
 
             If Not FD.BackImage Is Nothing Then
-                Me.BackgroundImage = EFCP.eaf_FD.BackImage
+                Me.BackgroundImage = FD.BackImage
                 Me.BackgroundImageLayout = ImageLayout.Stretch
 
             Else
@@ -330,6 +340,9 @@ Friend Class FB_Panel
 
             ' Set the context menu of the panel
 
+            If Me.ContextMenu IsNot Nothing Then
+                Me.ContextMenu.Dispose()
+            End If
             Me.ContextMenu = cmsPanel
 
 
