@@ -65,6 +65,12 @@ Public Class JobTests
         Assert.Same(fd, EFCP.eaf_FD)
         Assert.Equal("eaFormsBuilder - Formname: Gamma", OpenForm("FB_Form").Text)
         Assert.True(List(d).Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(4).Text = "Gamma").Selected)
+        Dim shown As FormDefinitions.FormDefinition = Nothing
+        Dim h As FormDesigner.ViewExampleFormEventHandler = Sub(f) shown = f
+        AddHandler FormDesigner.ViewExampleForm, h
+        Click(d, "btViewForm")
+        RemoveHandler FormDesigner.ViewExampleForm, h
+        Assert.Same(fd, shown)
     End Sub
 
     <Fact>
@@ -89,6 +95,10 @@ Public Class JobTests
         Assert.Contains("delete the selected Form Definition - permanently", Said.Last)
         Assert.Null(Def("Beta"))
         Assert.Equal(2, List(d).Items.Count)
+        ' The deleted definition is no longer current, so Copy has nothing to copy.
+        AnswerMsg("OK")
+        Click(d, "btCopyForm")
+        Assert.Equal(2, EFCP.FBFS.FDs.Count)
     End Sub
 
     <Fact>

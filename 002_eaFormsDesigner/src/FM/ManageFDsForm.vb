@@ -36,7 +36,6 @@ Namespace FM
         Friend Shared DataToSave As Boolean = False
         Friend Shared FormClosed As Boolean = False
         Friend WithEvents FormClosedEvent As FB_Form
-        Private SelectedItemFD As FormDefinition = Nothing
         Private mnuContextMenu As ContextMenu
 
         ''' <summary>
@@ -436,9 +435,9 @@ Namespace FM
                 End If
                 ' The previewed definition is marked active, and this is left in place after the
                 ' preview.
-                SelectedItemFD.isActive = True
+                EFCP.eaf_FD.isActive = True
                 Cursor.Current = Cursors.WaitCursor
-                FormDesigner.raiseViewExampleElementEvent(SelectedItemFD)
+                FormDesigner.raiseViewExampleElementEvent(EFCP.eaf_FD)
             Catch ex As Exception
                 xeaLogger.reportException("Manage form definitions - View Form Definition in User mode Exception", ex.ToString)
 
@@ -673,8 +672,10 @@ Namespace FM
         ''' </summary>
         Private Sub addContextMenu()
             Try
+                Dim oldContextMenu As ContextMenu = Me.ContextMenu
                 mnuContextMenu = New ContextMenu()
                 Me.ContextMenu = mnuContextMenu
+                If oldContextMenu IsNot Nothing Then oldContextMenu.Dispose()
                 Dim mnuEditFormDefinition As MenuItem = New MenuItem("&Edit Form Definition")
                 Dim mnuCopyFormDefinition As MenuItem = New MenuItem("&Copy Form Definition")
                 Dim mnuDeleteForm As MenuItem = New MenuItem("&Delete Form Definition")
@@ -748,7 +749,10 @@ Namespace FM
                             Exit Try
                         End If
                     End If
+                    ' An open designer is closed first, as it works on the current definition.
+                    If _FMDesignerForm IsNot Nothing Then _FMDesignerForm.closeMe()
                     EFCP.FBFS.DeleteFD(EFCP.eaf_FD)
+                    EFCP.eaf_FD = Nothing
                     ' The row indexes are no longer valid after a delete. Clearing the index stops
                     ' Panel1_MouseHover from reselecting a stale row.
                     mySelectedIndex = -1
@@ -824,6 +828,7 @@ Namespace FM
                     btEdit.ForeColor = System.Drawing.Color.Red
                     ' The closed handler saves the designer store and hides the property grid each
                     ' time the designer closes.
+                    RemoveHandler _FMDesignerForm.FormClosedEvent, AddressOf FormClosedEventhandler
                     AddHandler _FMDesignerForm.FormClosedEvent, AddressOf FormClosedEventhandler
                 End If
                 ' If getFBForm returns Nothing, this line throws, and the function returns Nothing
@@ -899,9 +904,9 @@ Namespace FM
                     My.Settings.FM_Col2 = 4 * elementWidth
                     My.Settings.Save()
                 End If
-                ' Form Name gets the width left after columns 1 to 3, and column 0 is not
-                ' deducted. For example, 1097 - (195 + 260 + 260) gives 382.
-                Dim lOtherColumns As Integer = My.Settings.FM_Col0 + My.Settings.FM_Col1 + My.Settings.FM_Col2
+                ' Form Name gets the width left after columns 0 to 3. For example,
+                ' 1097 - (130 + 195 + 260 + 260) gives 252.
+                Dim lOtherColumns As Integer = My.Settings.FM_Col + My.Settings.FM_Col0 + My.Settings.FM_Col1 + My.Settings.FM_Col2
 
                 pLv.Columns(0).Width = My.Settings.FM_Col
                 pLv.Columns(1).Width = My.Settings.FM_Col0
@@ -1211,13 +1216,13 @@ Namespace FM
                 If Not lvInited Then
                     Exit Try
                 End If
-                ' Only FM_Col0 is compared with the list width. When it is wider, the first four
-                ' columns each fall back to a fifth of the width. For example, 1097 / 5 = 219.4 is
-                ' stored as 219.
-                If My.Settings.FM_Col0 > lvFBLibrary.Width Or _
+                ' Each of the first four stored widths is compared with the list width. When any
+                ' is wider, the first four columns each fall back to a fifth of the width. For
+                ' example, 1097 / 5 = 219.4 is stored as 219.
+                If My.Settings.FM_Col > lvFBLibrary.Width Or _
                     My.Settings.FM_Col0 > lvFBLibrary.Width Or _
-                    My.Settings.FM_Col0 > lvFBLibrary.Width Or _
-                    My.Settings.FM_Col0 > lvFBLibrary.Width Then
+                    My.Settings.FM_Col1 > lvFBLibrary.Width Or _
+                    My.Settings.FM_Col2 > lvFBLibrary.Width Then
                     Dim newCW As Integer = lvFBLibrary.Width / 5
                     My.Settings.FM_Col = newCW
                     My.Settings.FM_Col0 = newCW
@@ -1290,11 +1295,11 @@ Namespace FM
                 End If
                 If CW <= TotalWidth Then
                     Dim DiffCW As Integer = Math.Abs(CW - TotalWidth)
-                    ' Column 4 is set to the gap, not to its own width plus the gap. For example,
+                    ' Column 4 is set to its own width plus the gap. For example,
                     ' with a width of 1097 and columns of 130, 195, 260, 260 and 200 (sum 1045),
-                    ' column 4 becomes 52. When the sum is larger than the width, nothing is
+                    ' column 4 becomes 252. When the sum is larger than the width, nothing is
                     ' resized, but the widths are still saved.
-                    lvFBLibrary.Columns(ColSwaptoLast).Width = DiffCW
+                    lvFBLibrary.Columns(ColSwaptoLast).Width = lvFBLibrary.Columns(ColSwaptoLast).Width + DiffCW
                 End If
                 My.Settings.FM_Col = lvFBLibrary.Columns(0).Width
                 My.Settings.FM_Col0 = lvFBLibrary.Columns(1).Width
@@ -1355,9 +1360,6 @@ Namespace FM
                             End If
                             selecting = False
                             btViewForm.Enabled = True
-                            ' The preview button uses this field, so it shows the last definition
-                            ' picked here.
-                            SelectedItemFD = EFCP.eaf_FD
                         End If
 
                         ' work out what item we have 
