@@ -61,7 +61,7 @@ Friend Class frmNewConnectorInformation
     Private Sub btSave_Click(sender As Object, e As EventArgs) Handles btSave.Click
         Try
             'collect data - form name
-            If tbName.Text <> "Enter a unique name for form" Then
+            If tbName.Text <> "Enter a unique name for form" AndAlso tbName.Text <> "" Then
                 eaFormslibrary.EFCP.eaf_FD.Name = tbName.Text
             Else
                 VelriNex.eafMsgBox.say("Please enter a name for your form", MsgBoxStyle.OkOnly, MsgBoxStyle.Question, "Form name", 0)
@@ -71,7 +71,7 @@ Friend Class frmNewConnectorInformation
             ' placeholder text when this check exits. The same applies to Name if a later check
             ' fails.
             eaFormslibrary.EFCP.eaf_FD.Notes = rtbNotes.Text
-            If rtbNotes.Text = "Enter a description for the form" Then
+            If rtbNotes.Text = "Enter a description for the form" OrElse rtbNotes.Text = "" Then
                 VelriNex.eafMsgBox.say("Please provide a description for your form", MsgBoxStyle.OkOnly, MsgBoxStyle.Question, "Form Description", 0)
                 Exit Sub
             End If
@@ -174,8 +174,8 @@ Friend Class frmNewConnectorInformation
             For Each elementType In eaFormslibrary.reference.ReferenceTypeLists.CreateConnectorTypesList(eaFormslibrary.EFCP.eaf_Repository, Me.currentMDG)
                 cbElementType.Items.Add(elementType)
             Next
-            ' With one item or none, nothing is preselected and the user must pick.
-            If cbElementType.Items.Count > 1 Then
+            ' With no items nothing is preselected.
+            If cbElementType.Items.Count > 0 Then
                 ' Changing the index raises cbFormType_SelectedIndexChanged, which fills the
                 ' stereotype list.
                 cbElementType.SelectedIndex = 0
