@@ -44,10 +44,10 @@ Friend Class frmNewElementInformation
 
     Private Sub btSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSave.Click
         Try
-            ' Only the exact placeholder text from Load is rejected, so the two strings must stay
-            ' identical. The designer's default text is overwritten in Load and plays no part
-            ' here.
-            If tbName.Text <> "Enter a unique name for form" Then
+            ' The exact placeholder text from Load is rejected, as is an empty name, so the two
+            ' strings must stay identical. The designer's default text is overwritten in Load and
+            ' plays no part here.
+            If tbName.Text <> "Enter a unique name for form" AndAlso tbName.Text <> "" Then
                 EFCP.eaf_FD.Name = tbName.Text
             Else
                 ' ask for unique name
@@ -56,7 +56,7 @@ Friend Class frmNewElementInformation
             End If
 
             EFCP.eaf_FD.Notes = rtbNotes.Text
-            If rtbNotes.Text = "Enter a description for the form" Then
+            If rtbNotes.Text = "Enter a description for the form" OrElse rtbNotes.Text = "" Then
                 ' ask for description
                 eafMsgBox.say("Please provide a description for your form", Microsoft.VisualBasic.MsgBoxStyle.OkOnly, Microsoft.VisualBasic.MsgBoxStyle.Question, "Form Description", 0)
 
@@ -162,9 +162,9 @@ Friend Class frmNewElementInformation
             For Each itemName As Object In eaFormslibrary.reference.ReferenceTypeLists.CreateElementTypesList(eaFormslibrary.EFCP.eaf_Repository, currentMDG)
                 cbElementType.Items.Add(itemName)
             Next
-            ' With zero or one item nothing is preselected. Setting index 0 raises
+            ' With no items nothing is preselected. Setting index 0 raises
             ' cbFormType_SelectedIndexChanged, which fills the stereotype list.
-            If cbElementType.Items.Count > 1 Then
+            If cbElementType.Items.Count > 0 Then
                 cbElementType.SelectedIndex = 0
             End If
         Catch ex As Exception
