@@ -4,7 +4,7 @@ Friend Class frmPropertyGrid
     Friend Shared Sub ViewPropetiesVisible(pVisible As Boolean)
         ' Stored even with no window, so the next ViewProperties call obeys it.
         _Display = pVisible
-        If theForm Is Nothing Then
+        If theForm Is Nothing OrElse theForm.IsDisposed Then
         Else
             theForm.Visible = pVisible
         End If
