@@ -368,6 +368,10 @@ Public Class JobTests
             Assert.Equal("M1", Reload(motor).Alias)
             Dim added = Reload(e).Elements.Cast(Of EA.Element).Single(Function(x) x.Name = "Seal")
             Assert.Equal("S1", added.Alias)
+            ' Double-clicking a new named row creates its element once.
+            g.CurrentCell = g.Rows(g.Rows.Add(0, "Gasket", "G1")).Cells(1)
+            g.GetType().GetMethod("DataGridMouseDoubleClickEvents", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {g, EventArgs.Empty})
+            Assert.Single(Reload(e).Elements.Cast(Of EA.Element).Where(Function(x) x.Name = "Gasket"))
         End Using
     End Sub
 

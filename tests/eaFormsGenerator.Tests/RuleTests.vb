@@ -116,13 +116,15 @@ Public Class RuleTests
         Using h As New Host
             Dim e = h.Add("Pump", "Class")
             h.Add("Valve", "Class")
+            Dim valves As EA.Package = h.Pkg.Packages.AddNew("Valve", "")
+            valves.Update()
             h.Repo.Searches("ByName") = "SELECT ea_guid FROM t_object WHERE Name = '<Search Term>'"
             Dim grid = JobTests.Grid("EA Search")
             grid.DGDefinition.triplets.Stereotype = "ByName"
             grid.DGDefinition.triplets.MainStereotype = "Valve"
             h.Show(e, grid, JobTests.Btn("Update"))
             Dim g = CType(h.Ctl("grid"), DataGridView)
-            Assert.Equal("Valve", g.Rows(0).Cells("element.Name").Value)
+            Assert.Equal({"Valve", "Valve"}, {g.Rows(0).Cells("element.Name").Value, g.Rows(1).Cells("element.Name").Value})
             g.Rows.Add(0, "Extra", "")
             h.AnswerMessage()
             h.Click("Update")

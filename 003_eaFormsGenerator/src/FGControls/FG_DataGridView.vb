@@ -587,6 +587,7 @@ Namespace FGControls
                 ' Saving first lets edits in this grid reach the repository before another form
                 ' opens or this panel closes.
                 saveDatagridData()
+                itemID = CInt(myDG.Item(0, myRowIndex).Value)
 
                 ' Only the element.Name column triggers creation here, and an empty name is stored
                 ' as UN-NAMED.
@@ -895,7 +896,7 @@ Namespace FGControls
                     Dim myItem As Element = CType(searchItems.GetAt(CShort(ii)), Element)
                     If myItem.Type = "Package" Then
                         Dim currPackage As EA.Element = EFCP.eaf_Repository.GetElementByGuid(myItem.ElementGUID)
-                        myArrayList.Add(currPackage)
+                        myDerivedArrayList.Add(currPackage)
                     ElseIf xeaElement.isValidElementType(myItem.Type) Then
                         myDerivedArrayList.Add(myItem)
                     Else
@@ -1081,18 +1082,19 @@ Namespace FGControls
             Dim ellipsisFontSize As Single = 9
             Dim ellipsisAdjustment As Single = 1
 
-            Dim g As Graphics = grid.CreateGraphics()
-            Dim ellipsisWidth As Single = g.MeasureString(text, New Font(ellipsisFontString, ellipsisFontSize)).Width
+            Using g As Graphics = grid.CreateGraphics(), ellipsisFont As New Font(ellipsisFontString, ellipsisFontSize)
+                Dim ellipsisWidth As Single = g.MeasureString(text, ellipsisFont).Width
 
-            If g.MeasureString(text, New Font(ellipsisFontString, ellipsisFontSize)).Width <= columnWidth + ellipsisAdjustment Then
-                Return text
-            Else
+                If g.MeasureString(text, ellipsisFont).Width <= columnWidth + ellipsisAdjustment Then
+                    Return text
+                Else
 
-                While g.MeasureString(text & ellipsis, New Font(ellipsisFontString, ellipsisFontSize)).Width > columnWidth + ellipsisAdjustment
-                    text = text.Substring(0, text.Length - 1)
-                End While
-                Return text & ellipsis
-            End If
+                    While g.MeasureString(text & ellipsis, ellipsisFont).Width > columnWidth + ellipsisAdjustment
+                        text = text.Substring(0, text.Length - 1)
+                    End While
+                    Return text & ellipsis
+                End If
+            End Using
         End Function
         Private Sub DG_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
             sizeColumns()
@@ -1330,7 +1332,7 @@ Namespace FGControls
             Try
                 ' A locked panel writes nothing but still reports success.
                 If Not (myPanel.LockedItem) Then
-                    Me.saveDatagridData()
+                    If Not Me.saveDatagridData() Then Return False
                 End If
                 Return True
             Catch ex As Exception
