@@ -30,6 +30,7 @@ Friend Class FG_Label
 
         Try
             MyBase.Name = pCD.name
+            Me.Name = pCD.name
             Size = ControlSupportFunctions.CheckMinSize(New Size(pCD.width, pCD.height))
             Location = New Point(pCD.x, pCD.y)
             AutoSize = pCD.autosize
