@@ -87,6 +87,7 @@ Friend Class FG_ListView
             AddHandler ColumnClick, AddressOf listViewsort
             AddHandler MouseUp, AddressOf lv_MouseUp
             AddHandler Resize, AddressOf lv_Resize
+            AddHandler Disposed, AddressOf lv_Disposed
 
             If Not pToolTip Is Nothing Then
                 pToolTip.SetToolTip(Me, myCD.tooltip)
@@ -143,6 +144,11 @@ Friend Class FG_ListView
         sizeColumns()
     End Sub
 
+    Private Sub lv_Disposed(sender As Object, e As EventArgs)
+        RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExnHandler
+        RemoveHandler System.Windows.Forms.Application.ThreadException, AddressOf MYThreadHandler
+    End Sub
+
     Friend Sub initListView(Optional IDWidth As Integer = 0, Optional TypeWidth As Integer = 0)
         Try
             'Clear out the listview
@@ -164,7 +170,7 @@ Friend Class FG_ListView
                 Exit Sub
             End If
 
-            Dim usedWidth = IDWidth + TypeWidth
+            Dim usedWidth = Columns.Item(IDIdx).Width + Columns.Item(TypeIdx).Width
             Dim nameIdx = ColumnSettings.Names.Count - 1
             For cIdx = 0 To nameIdx - 1
                 colHdr = Columns.Add(ColumnSettings.Names(cIdx))
@@ -194,8 +200,11 @@ Friend Class FG_ListView
             End If
             Dim colCount = Columns.Count
 
-            Dim prenw As Integer = Columns.Item(2).Width
-            Columns.Item(3).Width = Me.Width - prenw
+            Dim prenw As Integer = 0
+            For cIdx = 0 To colCount - 2
+                prenw += Columns.Item(cIdx).Width
+            Next
+            Columns.Item(colCount - 1).Width = Me.Width - prenw
         Catch ex As Exception
             XEALogger.reportException(ex.ToString, "")
         End Try
