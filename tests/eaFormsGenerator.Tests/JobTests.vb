@@ -254,6 +254,15 @@ Public Class JobTests
                                            End Sub)
             Host.DoubleClickRow(h.Ctl("lvConnTags"), 0)
             Assert.Equal({"Flow|12"}, Host.Rows(h.Ctl("lvConnTags")))
+            ' Of two tags with the same name, the row double-clicked is the one edited.
+            c.TaggedValues.AddNew("Flow", "20").Update()
+            h.Show(c, LV("lvConnTags"), Btn("Add connector tag"))
+            h.Answer("frmConnTaggedValue", Sub(f)
+                                               Host.Find(f, "tbValue").Text = Host.Find(f, "tbValue").Text & "5"
+                                               Host.Press(f, "btSave")
+                                           End Sub)
+            Host.DoubleClickRow(h.Ctl("lvConnTags"), 1)
+            Assert.Equal({"Flow|12", "Flow|205"}, Host.Rows(h.Ctl("lvConnTags")))
         End Using
     End Sub
 

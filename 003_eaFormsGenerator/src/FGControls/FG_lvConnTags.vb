@@ -56,6 +56,7 @@ Partial Class FG_lvConnTags
                 lvi.SubItems.Add("TaggedValue")
                 lvi.SubItems.Add(ltv.Name)
                 lvi.SubItems.Add(ltv.Value)
+                lvi.Tag = ltv
                 lrow = lrow + 1
             Next
         Catch ex As Exception
@@ -106,7 +107,6 @@ Partial Class FG_lvConnTags
         Dim lselected_subconnectorid As Integer
         Dim lsubtit As Object
         Dim ltaggedvalue As EA.ConnectorTag
-        Dim lvaltype As String
         Dim lftv As frmConnTaggedValue
 
         Try
@@ -120,9 +120,9 @@ Partial Class FG_lvConnTags
                 If CDbl(lselected_subconnector) <> myPanel.Connector.ConnectorID Then
                     PririLia.xeaLogger.DebugWrite("Mismatch of Element in Tagged values")
                 End If
-                ' Column 2 holds the tag name, and the tag is looked up again by that name.
-                lvaltype = lsubtit.item(2).text
-                ltaggedvalue = VelriNex.xeaObject.xeaConnectorTaggedValues.getConnectorTaggedValue(EFCP.eaf_Repository, myPanel.Connector, lvaltype)
+                ' The tag itself is taken from the selected row, so of two tags with the same
+                ' name the one clicked is edited.
+                ltaggedvalue = sender.Items(sender.selectedindices.item(0)).Tag
 
                 If Not ltaggedvalue Is Nothing Then
 

@@ -67,8 +67,17 @@ Friend Class frmConnTaggedValue
             ' OK is set first so that a false result or an exception can turn it into Cancel.
             DialogResult = Windows.Forms.DialogResult.OK
 
-            ' Update the connector wrapped tagged value using velriNex
-            If Not VelriNex.xeaObject.xeaConnectorTaggedValues.setValue(_Repository, _Connector, _TV.Name, TVValue, True, False) Then
+            ' The tag being edited is written itself, so of two tags with the same name the right
+            ' one changes. Values longer than 255 characters go into Notes.
+            If Len(TVValue) > 255 Then
+                _TV.Value = "<memo>"
+                _TV.Notes = TVValue
+            Else
+                _TV.Value = TVValue
+            End If
+            If _TV.Update() Then
+                _Connector.TaggedValues.Refresh()
+            Else
                 PririLia.xeaLogger.write("Failed to update tagged value " & _TV.Name & " for element " & _Connector.Name, PririLia.xeaLogger.XEALogLevel.Info, "")
                 DialogResult = Windows.Forms.DialogResult.Cancel
 
