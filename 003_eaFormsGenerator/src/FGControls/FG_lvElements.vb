@@ -100,7 +100,7 @@ Namespace FGControls
             Dim errorString As String
             Dim SplitNum As Integer = 1
             Dim i, j As Integer
-            Dim ThisGUID As String
+            Dim ThisGUID As String = ""
             Try
 
                 ' Cleared first so repeated refreshes do not duplicate rows.
@@ -113,9 +113,11 @@ Namespace FGControls
                     elementCount = myPackage.Elements.Count
                     ' The collection is zero-based, so an empty package runs no iterations.
                     For i = 0 To elementCount - 1
+                        ThisGUID = ""
                         thisElementfromcollection = myPackage.Elements.GetAt(i)
                         ' Null entries are skipped, so there can be fewer rows than elementCount.
                         If thisElementfromcollection IsNot Nothing Then
+                            ThisGUID = thisElementfromcollection.ElementGUID
                             ' Columns are ID, type, name, notes. The double-click handler reads
                             ' the ID back from the first column.
                             lvitem = Me.Items.Add(thisElementfromcollection.ElementID.ToString)
@@ -136,8 +138,10 @@ Namespace FGControls
                     For j = 0 To elementCount - 1
 
 
+                        ThisGUID = ""
                         thisElementfromcollection = myPanel.Element.Elements.GetAt(j)
                         If thisElementfromcollection IsNot Nothing Then
+                            ThisGUID = thisElementfromcollection.ElementGUID
                             lvitem = Me.Items.Add(thisElementfromcollection.ElementID.ToString)
 
                             lvitem.SubItems.Add(thisElementfromcollection.Type.ToString)
@@ -155,13 +159,10 @@ Namespace FGControls
             Catch seHx As System.Runtime.InteropServices.SEHException
                 errorString = "Error from EA - usually a rogue element in database, and it is likely that EA will now crash - " & vbCrLf & vbCrLf
                 errorString = errorString & "Error message " & seHx.Message & " Stack trace " & seHx.StackTrace & vbCrLf
-                errorString = errorString & "Method name " & seHx.TargetSite.Name & vbCrLf
+                errorString = errorString & "Method name " & If(seHx.TargetSite IsNot Nothing, seHx.TargetSite.Name, "unknown") & vbCrLf
                 errorString = errorString & "Base exception " & seHx.GetBaseException().Message & vbCrLf
-                ' The GUID is taken from the type that declared the failing method. If no element
+                ' The GUID is that of the element being read when the error occurred. If no element
                 ' carries it, the message says no element was found.
-                Dim method As System.Reflection.MethodInfo = seHx.TargetSite
-                Dim objtype As Object = method.ReflectedType
-                ThisGUID = objtype.GUID.ToString
                 errorString = errorString & "Number of elements reported in collection = " & elementCount.ToString & vbCrLf
                 errorString = errorString & "Check if this matches with that seen in the project browser" & vbCrLf
                 errorString = errorString & "Object GUID {" & ThisGUID & "}" & vbCrLf & vbCrLf
