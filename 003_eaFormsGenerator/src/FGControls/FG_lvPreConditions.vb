@@ -70,9 +70,9 @@ Namespace FGControls
                 Dim i As Integer = 1
                 Items.Clear()
 
-                Dim ConstraintCount As Integer = myPanel.Element.Constraints.Count
                 myPanel.Element.Update()
                 myPanel.Element.Constraints.Refresh()
+                Dim ConstraintCount As Integer = myPanel.Element.Constraints.Count
 
                 ' An element with no constraints leaves the list empty, since the items were
                 ' already cleared.
