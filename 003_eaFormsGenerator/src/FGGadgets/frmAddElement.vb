@@ -167,9 +167,9 @@ Friend Class frmAddElement
     Private Sub btAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAdd.Click
         Try
 
-            ' Both references are required. The four-argument constructor never sets _Package, so
-            ' a form built with it always ends at the message below.
-            If _Element IsNot Nothing And _Package IsNot Nothing Then
+            ' The package is required only when the new element goes into it. The four-argument
+            ' constructor never sets _Package, so such a form can only add under a non-package element.
+            If _Element IsNot Nothing AndAlso (_Package IsNot Nothing OrElse (_isOwned AndAlso _Element.Type <> "Package")) Then
                 Dim lElement As EA.Element = Nothing
 
                 ' The connector type is checked before any element is created, so a rejected type
@@ -227,7 +227,7 @@ Friend Class frmAddElement
                     _Element.Connectors.Refresh()
 
                     lElement.Connectors.Refresh()
-                    _Package.Elements.Refresh()
+                    If _Package IsNot Nothing Then _Package.Elements.Refresh()
                 End If
 
                 Me.DialogResult = DialogResult.OK
