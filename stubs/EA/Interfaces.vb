@@ -80,6 +80,7 @@ Namespace EA
         ReadOnly Property Files As Collection
         Property Genfile As String
         Property Gentype As String
+        Function GetLastError() As String
         ReadOnly Property IsComposite As Boolean
         ReadOnly Property Issues As Collection
         Property Locked As Boolean

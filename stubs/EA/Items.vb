@@ -248,6 +248,10 @@ Namespace EA
             End Get
         End Property
 
+        Public Function GetLastError() As String Implements EA.Element.GetLastError
+            Return LastError
+        End Function
+
         Public Function Update() As Boolean Implements EA.Element.Update
             If PackageID = 0 Then LastError = "Element has no package" : Return False
             If Not Save() Then Return False

@@ -131,7 +131,9 @@ Friend Class frmEditActors
             myActor.Name = tbName.Text
             myActor.Notes = TextConversion.convertRTF2EA(myRepository, RtbEditor.rtb.Rtf)
 
-            myActor.Update()
+            If Not myActor.Update() Then
+                Throw New Exception(myActor.GetLastError())
+            End If
 
             ' now notify windows and start this form
             myRepository.AdviseElementChange(myActor.ElementID)
