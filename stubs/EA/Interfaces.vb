@@ -195,6 +195,7 @@ Namespace EA
     Public Interface Parameter
         Property Name As String
         ReadOnly Property ObjectType As ObjectType
+        Property Type As String
     End Interface
     Public Interface TaggedValue
         Property ElementID As Integer

@@ -701,7 +701,7 @@ Namespace EA
         Public Property ParameterGUID As String = ""
         Public Property OperationID As Integer
         Public Property Name As String = "" Implements EA.Parameter.Name
-        Public Property Type As String = ""
+        Public Property Type As String = "" Implements EA.Parameter.Type
         Public Property [Default] As String = ""
         Public Property Notes As String = ""
         Public Property Pos As Integer

@@ -472,13 +472,18 @@ Public Class JobTests
                                       Host.Press(f, "btAddUpdate")
                                   End Sub)
             h.Click("Add Operation")
+            Dim p As Object = Reload(e).Methods.Cast(Of EA.Method).Single().Parameters.AddNew("rate", "int")
+            p.Update()
+            Dim parameters As String = Nothing
             h.Answer("frmMethod", Sub(f)
+                                      parameters = Host.Find(f, "rtbParameters").Text
                                       Host.Find(f, "tbAlias").Text = "go"
                                       Host.Press(f, "btAddUpdate")
                                   End Sub)
             Host.DoubleClickRow(h.Ctl("lvOperations"), 0)
             Dim m = Reload(e).Methods.Cast(Of EA.Method).Single()
             Assert.Equal("start:go", m.Name & ":" & m.Alias)
+            Assert.Equal("rate:int", parameters)
         End Using
     End Sub
 

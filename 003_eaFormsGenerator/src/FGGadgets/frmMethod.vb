@@ -120,7 +120,7 @@ Public Class frmMethod
                 ' Parameters are listed as name:type and cannot be edited in this form.
                 If myOperation.Parameters.Count > 0 Then
                     For Each myPPaT As EA.Parameter In myOperation.Parameters
-                        parameterString = parameterString & myPPaT.Name & ":" & myPPaT.ObjectType & ", "
+                        parameterString = parameterString & myPPaT.Name & ":" & myPPaT.Type & ", "
                     Next
                     ' Drops the trailing ", " left by the loop, e.g. "a:int, b:string, " becomes
                     ' "a:int, b:string".
