@@ -179,10 +179,16 @@ Public Class FG_Panel 'was FG_Dialog
         Try
             RefreshingPanelFlag = True
             ' Existing controls are removed first, so a regeneration does not add a second set.
+            Dim oldControls(Me.Controls.Count - 1) As Control
+            Me.Controls.CopyTo(oldControls, 0)
             Me.Controls.Clear()
+            For Each oldControl As Control In oldControls
+                oldControl.Dispose()
+            Next
             If Me.EAItem.EAItemObject Is Nothing Then
                 xeaLogger.reportApplicationError("No EAFObject configured for Generate All controls" & vbCrLf &
                                                 "Unable to present contents")
+                RefreshingPanelFlag = False
                 Exit Sub
             End If
 
@@ -357,6 +363,7 @@ Public Class FG_Panel 'was FG_Dialog
                                     Case "lvSQL"
                                         _ListView = New FG_lvSQL(Me, pControl, _Tooltip)
                                     Case Else
+                                        _ListView = Nothing
                                         xeaLogger.DebugWrite("FG Panel content - unsupported listview " & _lvType.ToString)
                                 End Select
                             End If
