@@ -13,6 +13,7 @@ Public Class MDGTests
         "<Stereotype name=""Hazard"" notes=""""><AppliesTo><Apply type=""Requirement""/></AppliesTo>" &
         "<TaggedValues><Tag name=""Severity"" type=""enumeration"" values=""Low,High"" default=""Low""/><Tag name=""Likelihood""/></TaggedValues></Stereotype>" &
         "<Stereotype name=""MajorHazard"" generalizes=""Hazard""/>" &
+        "<Stereotype name=""MinorHazard"" metatype=""Minor Hazard"" generalizes=""Hazard""/>" &
         "<Stereotype name=""Mitigates""><AppliesTo><Apply type=""Dependency""/></AppliesTo><TaggedValues><Tag name=""Coverage""/></TaggedValues></Stereotype>" &
         "</Stereotypes></Content></UMLProfile></UMLProfiles></MDG.Technology>"
 
@@ -38,6 +39,7 @@ Public Class MDGTests
             Assert.Equal({"Likelihood", "Reviewer", "Severity"},
                          xeaTaggedValues.getListOfTaggedValuesForEAItem(xeaObjectType.Element, repo, "Hazard", "Safety").Cast(Of String))
             Assert.Equal("Requirement", MDGInformation.CoreElementType("Safety", "MajorHazard"))
+            Assert.Equal("Requirement", MDGInformation.CoreElementType("Safety", "MinorHazard"))
             Assert.Equal("Dependency", MDGInformation.CoreConnectorType("Safety", "Mitigates"))
             Assert.Equal({"Coverage"}, xeaTaggedValues.getListOfTaggedValuesForEAItem(xeaObjectType.Connector, repo, "Mitigates", "Safety").Cast(Of String))
         Finally

@@ -108,11 +108,7 @@ Namespace MDG
       Try
         Dim lMDGSrchKey As String = getMDGKeyFromName(pMDGName)
         If MDGStore.ContainsKey(lMDGSrchKey) Then
-          ' A cached MDG with no elements and no connectors returns True. It leaves the current
-          ' dictionaries pointing at whatever was set before.
-          If MDGStore(lMDGSrchKey).MDGelements.count < 1 And MDGStore(lMDGSrchKey).MDGConnectors.count < 1 Then
-            Return True
-          End If
+          ' A cached MDG, also one with no elements and no connectors, becomes the current one.
           currentMDGStereoTypedElementInformation = MDGStore(lMDGSrchKey).MDGelements
           currentMDGStereoTypedConnectorInformation = MDGStore(lMDGSrchKey).MDGconnectors
           Return True
@@ -132,7 +128,11 @@ Namespace MDG
         End If
         ' Add throws if the key is already present. Callers reach this only after the cache test
         ' above.
-        MDGStore.Add(lMDGSrchKey, ReadMDG(lMDGDefn))
+        Dim lMDGDicts As MDGDictionaries = ReadMDG(lMDGDefn)
+        If lMDGDicts Is Nothing Then
+          Return False
+        End If
+        MDGStore.Add(lMDGSrchKey, lMDGDicts)
         currentMDGStereoTypedElementInformation = MDGStore(lMDGSrchKey).MDGelements
         currentMDGStereoTypedConnectorInformation = MDGStore(lMDGSrchKey).MDGconnectors
         Return True
@@ -392,6 +392,7 @@ Namespace MDG
       Try
         lMDGDict = New MDGDictionaries
         Dim lStereotypeInfoList As ArrayList = New ArrayList
+        Dim lGeneralizeList As ArrayList = New ArrayList
         Dim NameSpaceManager As New XmlNamespaceManager(myXMLDocument.NameTable)
         Dim myElement As XmlNode
         lconnector = False
@@ -439,7 +440,7 @@ Namespace MDG
                             End Select
                           Next
                           ' With no metatype, the generalized stereotype's name is kept as
-                          ' Metatype. The second pass uses it as the key of the base stereotype.
+                          ' Metatype. The second pass looks up the base by the generalized name.
                           If MetaType = "" And lGeneralize <> "" Then MetaType = lGeneralize
                           If lNameItem <> "" Then
                             lStereoTypeInfo = New StereotypedMDGInformation(lNameItem, MetaType, lNotes)
@@ -449,6 +450,7 @@ Namespace MDG
                             ' on to the next Stereotype node.
                             If lGeneralize <> "" Then
                               lStereotypeInfoList.Add(lStereoTypeInfo)
+                              lGeneralizeList.Add(lGeneralize)
                               Continue For
                             End If
                           End If
@@ -548,11 +550,14 @@ Namespace MDG
           End If
         Next
         ' Second pass: a parked stereotype takes the core type of the element stereotype named by
-        ' its Metatype. If no such entry is in MDGElements, it is dropped without a log entry. A
-        ' duplicate name makes Add throw, and the outer Catch then makes ReadMDG return Nothing.
-        For Each lStereoInfo As StereotypedMDGInformation In lStereotypeInfoList
-          If lMDGDict.MDGelements.containskey(lStereoInfo.Metatype) Then
-            Dim lBaseStereotype As StereotypedMDGInformation = lMDGDict.MDGelements.Item(lStereoInfo.Metatype)
+        ' its generalizes attribute. If no such entry is in MDGElements, it is dropped without a
+        ' log entry. A duplicate name makes Add throw, and the outer Catch then makes ReadMDG
+        ' return Nothing.
+        For lIndex As Integer = 0 To lStereotypeInfoList.Count - 1
+          Dim lStereoInfo As StereotypedMDGInformation = lStereotypeInfoList(lIndex)
+          Dim lBaseName As String = CStr(lGeneralizeList(lIndex))
+          If lMDGDict.MDGelements.containskey(lBaseName) Then
+            Dim lBaseStereotype As StereotypedMDGInformation = lMDGDict.MDGelements.Item(lBaseName)
             lStereoInfo.MDGType = lBaseStereotype.MDGType
             lMDGDict.MDGelements.Add(lStereoInfo.StereotypedItem, lStereoInfo)
           End If
