@@ -25,17 +25,18 @@ Public Class eafMsgBox
                                ByVal Optional helpIndex As Integer = 0) As MsgBoxResult
 
         Try
-            Dim dialog As New eafMsgBox
-            With dialog
-                .msg = prompt
-                .title = title
-                .style = BoxButtons
-                .severity = BoxStyle
-                .helpIndexNumber = helpIndex
+            Using dialog As New eafMsgBox
+                With dialog
+                    .msg = prompt
+                    .title = title
+                    .style = BoxButtons
+                    .severity = BoxStyle
+                    .helpIndexNumber = helpIndex
 
-            End With
+                End With
 
-            Return dialog.ShowDialog
+                Return dialog.ShowDialog
+            End Using
 
         Catch ex As Exception
             ' If building or showing the dialog throws, the error is logged and the caller gets
@@ -281,6 +282,7 @@ Public Class eafMsgBox
         GetStringWidth = g.MeasureString(sStr, lblMessage.Font).Width
         ' Clean up, free the graphics object
         g.Dispose()
+        txtBox.Dispose()
         g = Nothing
     End Function
 
@@ -294,6 +296,7 @@ Public Class eafMsgBox
         GetStringHeight = g.MeasureString(sStr, lblMessage.Font).Height
         ' Clean up, free the graphics object
         g.Dispose()
+        txtBox.Dispose()
         g = Nothing
     End Function
 
