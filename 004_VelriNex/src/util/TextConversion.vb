@@ -104,9 +104,9 @@ Public Class TextConversion
                     End Try
                 Case TextConversion.EATypes.EAShort
                     Try
-                        ' The short target is held as a Byte, so only values from 0 to 255
-                        ' convert; anything else gives Nothing.
-                        returnObject = CType(pObject, Byte)
+                        ' The short target is held as a Short, so only values in the Short
+                        ' range convert; anything else gives Nothing.
+                        returnObject = CType(pObject, Short)
                         success = True
                     Catch ex As Exception
                         returnObject = Nothing
