@@ -9,9 +9,9 @@ Public Class TimeConversion
 
     Public Shared Function convertDateToString(ByVal pDate As DateTime) As String
         Try
-            ' The / and : separators come from the current culture here, while parsing uses the
-            ' invariant culture.
-            Dim returnDateString As String = pDate.ToString(TimeConversion.dateFormatString)
+            ' The / and : separators come from the invariant culture here, as they do when
+            ' parsing.
+            Dim returnDateString As String = pDate.ToString(TimeConversion.dateFormatString, System.Globalization.CultureInfo.InvariantCulture)
             Return returnDateString
         Catch ex As Exception
             PririLia.xeaLogger.reportException("VelriNex Type Conversion - convertDateToString exception", ex.ToString)
@@ -29,8 +29,10 @@ Public Class TimeConversion
         Dim returnDateTime As DateTime = DateTime.Now
         Try
             ' Null, empty or mismatched text makes TryParseExact set DateTime.MinValue, so Now
-            ' survives only if the call throws.
-            DateTime.TryParseExact(pdate, TimeConversion.dateFormatString, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, returnDateTime)
+            ' is restored when the parse fails.
+            If Not DateTime.TryParseExact(pdate, TimeConversion.dateFormatString, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, returnDateTime) Then
+                returnDateTime = DateTime.Now
+            End If
         Catch ex As Exception
             returnDateTime = DateTime.Now
         End Try
