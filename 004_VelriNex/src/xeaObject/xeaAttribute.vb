@@ -196,10 +196,10 @@ Public Class xeaAttribute
 
         Try
             pAttribute = CType(Me.EAItemObject, EA.Attribute)
-            ' The Boolean from the tagged-value setter is discarded. Execution continues into the
-            ' Select below.
+            ' The Boolean from the tagged-value setter is returned directly, so the Select below
+            ' is not reached.
             If Left(pField, 3) = "TV." Then
-                xeaObject.xeaAttributeTaggedValues.setValue(pRepository, pAttribute, Right(pField, Len(pField) - 3), pValue, True, isRTF)
+                Return xeaObject.xeaAttributeTaggedValues.setValue(pRepository, pAttribute, Right(pField, Len(pField) - 3), pValue, True, isRTF)
             End If
 
             Select Case pField
@@ -238,7 +238,7 @@ Public Class xeaAttribute
                     pAttribute.IsID = CBool(util.TextConversion.convertToCorrectFormatForEA(pRepository, pValue, util.TextConversion.EATypes.EABoolean, False))
                     pAttribute.Update()
                 Case "attribute.IsOrdered"
-                    pAttribute.IsOrdered = CBool(util.TextConversion.convertToCorrectFormatForEA(pRepository, pValue, util.TextConversion.EATypes.EAString, False))
+                    pAttribute.IsOrdered = CBool(util.TextConversion.convertToCorrectFormatForEA(pRepository, pValue, util.TextConversion.EATypes.EABoolean, False))
                     pAttribute.Update()
                 Case "attribute.IsStatic"
                     pAttribute.IsStatic = CBool(util.TextConversion.convertToCorrectFormatForEA(pRepository, pValue, util.TextConversion.EATypes.EABoolean, False))
@@ -284,8 +284,7 @@ Public Class xeaAttribute
                     pAttribute.Visibility = CStr(util.TextConversion.convertToCorrectFormatForEA(pRepository, pValue, util.TextConversion.EATypes.EAString, False))
                     pAttribute.Update()
                 Case Else
-                    ' Unknown field names, including "TV." fields already handled above, are only
-                    ' logged, and the method still returns True.
+                    ' Unknown field names are only logged, and the method still returns True.
                     PririLia.xeaLogger.reportException("Set attribute value from control error : " & pField & " text " & pValue, "")
             End Select
         Catch ex As Exception
