@@ -91,4 +91,18 @@ Public Class WrapperTests
         Assert.Equal("mm", back.getValue(repo, "TV.Unit"))
     End Sub
 
+    <Fact>
+    Public Sub SelfLinkIsAddedAndDeletedBesideALinkFromAnotherElement()
+        Dim other As EA.Element = pkg.Elements.AddNew("Other", "Requirement")
+        other.Update()
+        Dim incoming As EA.Connector = other.Connectors.AddNew("", "Dependency")
+        incoming.SupplierID = el.ElementID
+        incoming.Update()
+        el.Connectors.Refresh()
+        Assert.True(xeaConnector.addConnectionBetweenElements(repo, el, el.ElementID, "Dependency", ""))
+        Assert.Equal(1, el.Connectors.Cast(Of EA.Connector).Count(Function(c) c.ClientID = el.ElementID And c.SupplierID = el.ElementID))
+        Assert.True(xeaConnector.deleteConnectionBetweenElements(repo, el, el.ElementID, "Dependency", ""))
+        Assert.NotNull(repo.GetConnectorByID(incoming.ConnectorID))
+    End Sub
+
 End Class

@@ -148,6 +148,7 @@ Public Class xeaConnector
             ' value writer.
             If Left(pField, 3) = "TV." Then
                 xeaConnectorTaggedValues.setValue(pRepository, tConnector, Right(pField, Len(pField) - 3), pValue, True, isRTF)
+                Return True
             End If
 
             Select Case pField
@@ -276,10 +277,10 @@ Public Class xeaConnector
             tRows = EADatabaseResults.findTextBetween(tResults, "<Row>", "</Row>")
             For Each iRow As String In tRows
                 Dim tStereotype = EADatabaseResults.findFirstTextBetween(iRow, "<Stereotype>", "</Stereotype>")
+                If tStereotype = "" Then
+                    tStereotype = "<All>"
+                End If
                 If Not rList.Contains(tStereotype) Then
-                    If tStereotype = "" Then
-                        tStereotype = "<All>"
-                    End If
                     rList.Add(tStereotype)
                 End If
             Next
@@ -389,11 +390,11 @@ Public Class xeaConnector
                 xeaLogger.reportApplicationError("Either Source or Destination element is null")
                 Return Nothing
             End If
-            ' For a self-link both ends are the same element, so only the supplier ID needs
-            ' checking.
+            ' For a self-link both ends are the same element, so client and supplier IDs must
+            ' both match it.
             If pSrcElement.ElementID = pDesElement.ElementID Then
                 For Each iConnector As Connector In pSrcElement.Connectors
-                    If iConnector.SupplierID = pSrcElement.ElementID And iConnector.SupplierID = pDesElement.ElementID Then
+                    If iConnector.ClientID = pSrcElement.ElementID And iConnector.SupplierID = pDesElement.ElementID Then
                         If iConnector.Type = pCT And iConnector.Stereotype = pCST Then
                             Return iConnector
                         End If
