@@ -87,6 +87,7 @@ Public Class xeaLogger
             _LogFileOn = value
             My.Settings.LoggingOn = value
             My.Settings.Save()
+            EnsureTraceWindowAvailable()
             If value Then
                 theTraceWindow.tbLogFilename.Text = _logFileName
             Else
@@ -172,6 +173,7 @@ Public Class xeaLogger
             If level <= _TraceLevel Then
 
                 'This is where we do the writing of the trace info
+                s = CStr(DateAndTime.Now) & " -  " & s
                 If _TracingOn Then
                     EnsureTraceWindowAvailable()
                     ' InfoCount goes up on every call, filtered or not, so this header appears
@@ -192,7 +194,6 @@ Public Class xeaLogger
                         theTraceWindow.LBTrace.Items.Add(Ver)
                     End If
 
-                    s = CStr(DateAndTime.Now) & " -  " & s
                     theTraceWindow.LBTrace.Items.Add(s)
 
                     ' Selecting the new item raises SelectedIndexChanged before addDetails has
@@ -202,17 +203,17 @@ Public Class xeaLogger
                         theTraceWindow.addDetails(details)
                     End If
                     theTraceWindow.Refresh()
-
-                    ' The file only receives lines that passed the level filter while tracing was
-                    ' on. The added vbCrLf plus WriteLine leave a blank line after each entry.
-                    If _LogFileOn And Not myStreamWriter Is Nothing Then
-                        s = s & vbCrLf
-                        myStreamWriter.WriteLine(s)
-                        theTraceWindow.tbLogFilename.Text = _logFileName
-
-                    End If
-                    
                 End If
+
+                ' The file receives every line that passed the level filter. The added vbCrLf
+                ' plus WriteLine leave a blank line after each entry.
+                If _LogFileOn And Not myStreamWriter Is Nothing Then
+                    s = s & vbCrLf
+                    myStreamWriter.WriteLine(s)
+                    theTraceWindow.tbLogFilename.Text = _logFileName
+
+                End If
+                    
                 ShowWindow(_TracingOn)
             End If
         Catch ex As Exception

@@ -33,8 +33,15 @@ Public Class LoggerTests
             Assert.Contains("shown-error", text)
             Assert.DoesNotContain("hidden-detail", text)
         End Using
-        xeaLogger.LogFileOn = False
+        ' The log file keeps receiving lines while the trace window is off.
         xeaLogger.TracingOn = False
+        xeaLogger.write("file-only-line", xeaLogger.XEALogLevel.Info)
+        Using r As New StreamReader(New FileStream(fileName.Replace("\", "/"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Assert.Contains("file-only-line", r.ReadToEnd())
+        End Using
+        xeaLogger.TracingOn = True
+        CType(TraceWindow().Controls.Find("BTCancelTracing", True)(0), Button).PerformClick()
+        xeaLogger.LogFileOn = False
     End Sub
 
 End Class
