@@ -318,8 +318,10 @@ Friend Class FG_TextBox
     End Sub
     Private Sub addContextMenu(sender As Object)
         Try
+            Dim oldContextMenu As System.Windows.Forms.ContextMenu = sender.ContextMenu
             mnuContextMenu = New System.Windows.Forms.ContextMenu()
             sender.ContextMenu = mnuContextMenu
+            If oldContextMenu IsNot Nothing Then oldContextMenu.Dispose()
             Dim openWindowsProg As New MenuItem("&Open using windows associated program")
             openWindowsProg.Enabled = True
             mnuContextMenu.MenuItems.Clear()
