@@ -365,9 +365,8 @@ Class afrmFormDefinition
             For Each stype In reference.ReferenceTypeLists.CreateElementTypesList(EFCP.eaf_Repository, currentMDG)
                 cbElementType.Items.Add(stype)
             Next
-            ' The first item is preselected only when there is more than one; a single-item list
-            ' stays unselected.
-            If cbElementType.Items.Count > 1 Then
+            ' The first item is preselected, also when it is the only one.
+            If cbElementType.Items.Count > 0 Then
                 cbElementType.SelectedIndex = 0
             End If
         Catch ex As Exception
@@ -385,7 +384,7 @@ Class afrmFormDefinition
             For Each stype In reference.ReferenceTypeLists.CreateConnectorTypesList(EFCP.eaf_Repository, currentMDG)
                 cbElementType.Items.Add(stype)
             Next
-            If cbElementType.Items.Count > 1 Then
+            If cbElementType.Items.Count > 0 Then
                 cbElementType.SelectedIndex = 0
             End If
         Catch ex As Exception
