@@ -68,12 +68,11 @@ Namespace FGControls
 
                 Me.Items.Clear()
                 Dim UseCount As Integer
-                ' The count is taken before Update and Refresh. The loop then reads the refreshed
-                ' collection using that count.
-                UseCount = myPanel.Element.Constraints.Count
 
                 myPanel.Element.Update()
                 myPanel.Element.Constraints.Refresh()
+                ' The count is taken after Refresh, so the loop reads the collection it counted.
+                UseCount = myPanel.Element.Constraints.Count
                 If UseCount < 1 Then Exit Sub
                 For e = 0 To UseCount - 1
 

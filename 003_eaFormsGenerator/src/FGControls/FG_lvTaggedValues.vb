@@ -45,11 +45,11 @@ Namespace FGControls
                 n = 1
                 Me.Items.Clear()
 
-                ' The count is taken before Refresh. An empty collection returns here with the
+                myPanel.Element.TaggedValues.Refresh()
+                ' The count is taken after Refresh. An empty collection returns here with the
                 ' list already cleared.
                 rowCount = myPanel.Element.TaggedValues.Count
                 If rowCount < 1 Then Return
-                myPanel.Element.TaggedValues.Refresh()
 
                 For index = 0 To rowCount - 1
                     _tv = myPanel.Element.TaggedValues.GetAt(index)
