@@ -1003,9 +1003,8 @@ Public Class xeaElement
                 ' The first query uses DISTINCT, so the in-use list has no repeats. Profile
                 ' stereotypes are added only when they are not already in the list, so a
                 ' stereotype both defined and in use appears once.
+                If lStereotype = "" Then lStereotype = "<All>"
                 If Not lReturn.Contains(lStereotype) Then
-
-                    If lStereotype = "" Then lStereotype = "<All>"
 
                     lReturn.Add(lStereotype)
 
