@@ -76,14 +76,14 @@ Namespace FGControls
                 If UseCount < 1 Then Exit Sub
                 For e = 0 To UseCount - 1
 
-                    Dim NextActor As EA.Constraint = myPanel.Element.Constraints.GetAt(e)
-                    If NextActor.Type = "Post-condition" Then
+                    Dim NextConstraint As EA.Constraint = myPanel.Element.Constraints.GetAt(e)
+                    If NextConstraint.Type = "Post-condition" Then
                         ' Column 0 holds the owning element's ID, not a constraint ID, so every
                         ' row has the same key. Rows are told apart only by the name in column 2.
                         newitem = Me.Items.Add(myPanel.Element.ElementID.ToString)
                         newitem.SubItems.Add("PostCondition")
-                        newitem.SubItems.Add(NextActor.Name)
-                        newitem.SubItems.Add(VelriNex.util.TextConversion.convertEA2TXT(EFCP.eaf_Repository, NextActor.Notes))
+                        newitem.SubItems.Add(NextConstraint.Name)
+                        newitem.SubItems.Add(VelriNex.util.TextConversion.convertEA2TXT(EFCP.eaf_Repository, NextConstraint.Notes))
                         nextlistitem += 1
                     End If
                 Next
