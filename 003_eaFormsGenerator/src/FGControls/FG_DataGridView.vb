@@ -1083,7 +1083,6 @@ Namespace FGControls
             Dim ellipsisAdjustment As Single = 1
 
             Using g As Graphics = grid.CreateGraphics(), ellipsisFont As New Font(ellipsisFontString, ellipsisFontSize)
-                Dim ellipsisWidth As Single = g.MeasureString(text, ellipsisFont).Width
 
                 If g.MeasureString(text, ellipsisFont).Width <= columnWidth + ellipsisAdjustment Then
                     Return text
