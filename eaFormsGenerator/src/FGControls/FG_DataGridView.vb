@@ -886,7 +886,6 @@ Namespace FGControls
         ''' collected before the failure is returned.
         ''' </summary>
         Private Function runSearch(ByVal SearchName As String, ByVal SearchTerm As String) As Collections.ArrayList
-            Dim myArrayList As New Collections.ArrayList
             Dim myDerivedArrayList As New Collections.ArrayList
 
             Try
