@@ -121,6 +121,11 @@ Friend Class ConfigurationFile
         Return False
     End Function
 
+    ' A name starting with http:// or https:// is downloaded; any other name is a file path.
+    Private Function isWebAddress(pName As String) As Boolean
+        Return Strings.Left(pName, Len(cHttp)) = cHttp OrElse Strings.Left(pName, Len(cHttps)) = cHttps
+    End Function
+
     Private Function getDateStamp() As UInt32
         Try
             Dim dstr As String = DateTime.Now.ToString("yyyyMMddHH")
@@ -137,7 +142,7 @@ Friend Class ConfigurationFile
         Dim cfglist As New ArrayList
         Try
 
-            If Strings.Left(ConfigurationFileName, Len(cHttp)) = cHttp OrElse Strings.Left(ConfigurationFileName, Len(cHttps)) = cHttps Then
+            If isWebAddress(ConfigurationFileName) Then
                 Dim apdata As String = System.Environment.GetFolderPath(
                 Environment.SpecialFolder.ApplicationData)
 
@@ -204,7 +209,7 @@ Friend Class ConfigurationFile
 
                     lRetFilename = directoryData & shortfile
 
-                    If Strings.Left(str, Len(cHttp)) = cHttp OrElse Strings.Left(str, Len(cHttps)) = cHttps Then
+                    If isWebAddress(str) Then
                         'download from remote location
                         Dim downloadClient As New System.Net.WebClient()
                         Dim BackupFileName As String = ""
@@ -441,7 +446,7 @@ Friend Class ConfigurationFile
 
                 ' Get the form definition file and save it to the AppData - defined location
 
-                If Strings.Left(FDFileName, Len(cHttp)) = cHttp OrElse Strings.Left(FDFileName, Len(cHttps)) = cHttps Then
+                If isWebAddress(FDFileName) Then
                     'download from remote location
                     Dim BackupFileName As String = ""
                     If System.IO.File.Exists(lRetFilename) Then
