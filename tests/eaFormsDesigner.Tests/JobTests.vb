@@ -163,6 +163,16 @@ Public Class JobTests
         Assert.Equal({3, 30, 40}, {cd.ControlID, cd.x, cd.y})
         Assert.IsType(Of Label)(p.Controls.Cast(Of Control).Last)
         Assert.Same(cd, Find(Of PropertyGrid)(OpenForm("frmPropertyGrid"), "PropertyGrid1").SelectedObject)
+        Dim f = p.FindForm
+        f.Height = 60
+        Pump()
+        File.Delete(EFCP.DesignerFSFilename)
+        Raise(f, "OnResizeEnd", EventArgs.Empty)
+        Assert.True(File.Exists(EFCP.DesignerFSFilename))
+        f.Height = 400
+        Pump()
+        Raise(f, "OnResizeEnd", EventArgs.Empty)
+        Assert.Equal(22, Find(Of SplitContainer)(f, "SC").Panel2.Height)
     End Sub
 
     <Fact>

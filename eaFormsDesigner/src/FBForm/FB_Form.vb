@@ -244,8 +244,11 @@ Partial Class FB_Form
         Try
             Dim lborder As Integer = CInt((Me.Width - Me.ClientSize.Width) / 2)
 
-            EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
-            EFCP.eaf_FD.width = sender.width
+            ' A minimized window's size is not the design size, so the definition keeps its own.
+            If Me.WindowState <> FormWindowState.Minimized Then
+                EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
+                EFCP.eaf_FD.width = sender.width
+            End If
 
             RemoveHandler EditFD.AdviseSizeChangeToFBForm, AddressOf resizeForm
             ' starting the do it yourself event. 
@@ -307,13 +310,14 @@ Partial Class FB_Form
     Private Sub FB_Form_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         If loadingflag Then Exit Sub ' to avoid statusbarmanagement
         If ResizingFromFD Then Exit Sub
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
         EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
         EFCP.eaf_FD.width = sender.width
-        ' Skips the splitter update when the window is barely taller than the strip, where the
-        ' distance would be too small to be valid.
-        If Me.Height - Me.FB_StatusStrip.Height > 10 Then
-            Me.SC.SplitterDistance = Me.Height - Me.FB_StatusStrip.Height
+        ' The strip's panel keeps its minimum height. The update is skipped when the window is too
+        ' low for both panels' minimum sizes, where no distance is valid.
+        If Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth >= Me.SC.Panel1MinSize Then
+            Me.SC.SplitterDistance = Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth
         End If
         Me.Refresh()
         setTT(EFCP.eaf_FD.width, EFCP.eaf_FD.Height)
@@ -332,7 +336,9 @@ Partial Class FB_Form
         EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
         EFCP.eaf_FD.width = sender.Width
 
-        Me.SC.SplitterDistance = Me.Height - Me.FB_StatusStrip.Height
+        If Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth >= Me.SC.Panel1MinSize Then
+            Me.SC.SplitterDistance = Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth
+        End If
         Me.Refresh()
         setTT(EFCP.eaf_FD.width, EFCP.eaf_FD.Height)
 
