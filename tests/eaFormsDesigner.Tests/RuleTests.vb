@@ -70,6 +70,7 @@ Public Class RuleTests
         Dim alpha = NewFD("Alpha")
         alpha.Controls.Add(Lbl(3, 10, 10))
         Dim beta = NewFD("Beta")
+        beta.Controls.AddRange({Lbl(5, 10, 10), Lbl(6, 10, 40), Lbl(5, 10, 70)})
         Dim d = OpenDesigner(alpha, beta)
         SelectRow(d, "Alpha")
         Answer("afrmFormDefinition", Sub(f)
@@ -88,9 +89,20 @@ Public Class RuleTests
                                      End Sub)
         ListMenu(d, "&Edit Form Definition")
         Dim copied = Def("Beta").Controls.Last
-        Assert.Equal({"lb3", "3", Def("Beta").sessionID.ToString}, {copied.name, copied.ControlID.ToString, copied.FormID.ToString})
+        Assert.Equal({"lb3", "6", Def("Beta").sessionID.ToString}, {copied.name, copied.ControlID.ToString, copied.FormID.ToString})
         Assert.NotSame(copied, Def("Alpha").Controls.Find(Function(c) c.name = "lb3"))
         Assert.Equal({"lb3", "btCancel"}, Def("Alpha").Controls.Select(Function(c) c.name))
+        List(d).SelectedItems.Clear()
+        SelectRow(d, "Beta")
+        Answer("afrmFormDefinition", Sub(f)
+                                         Dim lv = Find(Of ListView)(f, "lvControls")
+                                         lv.Items(2).Selected = True
+                                         lv.Items(3).Selected = True
+                                         Click(f, "btDeleteControls")
+                                         Click(f, "btClose")
+                                     End Sub)
+        ListMenu(d, "&Edit Form Definition")
+        Assert.Equal({"btSave", "btCancel", "lb3"}, Def("Beta").Controls.Select(Function(c) c.name))
     End Sub
 
     <Fact>

@@ -578,13 +578,15 @@ Class afrmFormDefinition
                 For i = 0 To EFCP.eaf_FD.Controls.Count - 1
                     target = EFCP.eaf_FD.Controls.Item(i)
                     If target.name = selected Then
-                        ' Each index found goes to the front of the list, so indices found later
-                        ' in a scan are removed first and removing them leaves lower indices
-                        ' unchanged.
-                        controlslist.Insert(0, i)
+                        ' Each index is listed once, however many selected rows share its name.
+                        If Not controlslist.Contains(i) Then controlslist.Add(i)
                     End If
                 Next
             Next
+            ' Highest index first, so removing one leaves the lower indices still to remove
+            ' unchanged.
+            controlslist.Sort()
+            controlslist.Reverse()
             If controlslist.Count > 0 Then
                 ' Removes by index straight from EFCP.eaf_FD.Controls; the definition changes at
                 ' once, not on Save.
