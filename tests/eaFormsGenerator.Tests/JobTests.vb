@@ -450,6 +450,13 @@ Public Class JobTests
             Assert.Equal("NoteLink", Reload(e).Connectors.Cast(Of EA.Connector).Single().Type)
             Dim placed = h.Repo.GetDiagramByID(d.DiagramID).DiagramObjects.Cast(Of EA.DiagramObject).Single(Function(x) x.ElementID = note.ElementID)
             Assert.Equal(120, placed.left)
+
+            Dim byPackage = CType(Activator.CreateInstance(GetType(FG_Panel).Assembly.GetType("eaFormsGenerator.FGGadgets.frmAddNote"),
+                                                           h.Repo, h.Pkg, 10, 10, 200, 100, Nothing, Nothing, Nothing), Form)
+            byPackage.Show()
+            Host.Press(byPackage, "btOK")
+            Assert.Equal(DialogResult.OK, byPackage.DialogResult)
+            Assert.Single(h.Repo.GetPackageByID(h.Pkg.PackageID).Elements.Cast(Of EA.Element), Function(x) x.Name = "Note for P")
         End Using
     End Sub
 

@@ -2,7 +2,7 @@ Namespace FGGadgets
 
 ''' <summary>
 ''' Dialog that adds a rich-text note element linked to the given element and places it on the
-''' current diagram.
+''' current diagram, or adds it to the given package.
 ''' </summary>
 Friend Class frmAddNote
 
@@ -123,6 +123,17 @@ Friend Class frmAddNote
                     PririLia.xeaLogger.write("Unable to add note")
                     Exit Sub
                 End If
+            End If
+            If Not myPackage Is Nothing Then
+                ' The package constructor keeps no diagram object to place the note beside, so the
+                ' note only goes into the package.
+                Dim newEl As EA.Element = myPackage.Elements.AddNew("Note for " & myPackage.Name, "Note")
+                newEl.Notes = myRepository.GetFieldFromFormat("RTF", eRTBNote.myRTF)
+                newEl.Update()
+                myPackage.Elements.Refresh()
+                Me.DialogResult = Windows.Forms.DialogResult.OK
+                Me.Close()
+                Exit Sub
             End If
         Catch ex As Exception
             PririLia.xeaLogger.reportException(ex.ToString)
