@@ -39,11 +39,17 @@ Public Class JobTests
             Dim e = h.Add("Pump", "Class")
             e.Notes = "Moves water"
             e.Update()
+            Dim pe = h.Pkg.Element
+            pe.Status = "Approved"
+            pe.Update()
             h.Show(e, New LabelProperties With {.name = "lb", .DisplayText = "Hello"}, TB("element.Name"),
                    New RichTextBoxProperties With {.name = "rt", .Datasource = "element.Notes"}, LV("lvAttributes"),
-                   New TextBoxProperties With {.name = "nt", .Datasource = "element.Notes", .width = 200, .height = 60})
-            Assert.Equal(5, h.Panel.Controls.Count)
+                   New TextBoxProperties With {.name = "nt", .Datasource = "element.Notes", .width = 200, .height = 60, .isReadOnly = True},
+                   New TextBoxProperties With {.name = "ps", .Datasource = "Linked package status", .DefaultValue = h.Pkg.PackageGUID})
+            Assert.Equal(6, h.Panel.Controls.Count)
             Assert.Equal(60, h.Ctl("nt").Height)
+            Assert.True(CType(h.Ctl("nt"), TextBox).ReadOnly)
+            Assert.Equal("Approved", h.Ctl("ps").Text)
             Assert.Equal("Hello", h.Ctl("lb").Text)
             Assert.Equal("Pump", h.Ctl("element.Name").Text)
             Assert.Equal("Moves water", h.Ctl("rt").Controls(0).Text.Trim())
@@ -145,7 +151,7 @@ Public Class JobTests
     <Fact>
     Public Sub C6_DoubleClickOnTheLinkedFileOpensItWithItsConfiguredProgram()
         Using h As New Host
-            Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+            Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "a " & Guid.NewGuid().ToString("N"))
             IO.Directory.CreateDirectory(dir)
             Dim file = IO.Path.Combine(dir, "run.txt"), marker = IO.Path.Combine(dir, "opened")
             IO.File.WriteAllText(file, "touch '" & marker & "'" & vbLf)
@@ -159,6 +165,13 @@ Public Class JobTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.True(IO.File.Exists(marker))
+            Dim box = h.Ctl("element.Genfile"), rightClick = New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
+            Host.Raise(box, "OnMouseDown", rightClick)
+            Assert.Equal(2, box.ContextMenu.MenuItems.Count)
+            box.Text = IO.Path.Combine(dir, "notes.dat")
+            IO.File.WriteAllText(box.Text, "")
+            Host.Raise(box, "OnMouseDown", rightClick)
+            Assert.Equal(1, box.ContextMenu.MenuItems.Count)
         End Using
     End Sub
 

@@ -84,7 +84,7 @@ Friend Class FG_TextBox
             Me.ForeColor = Color.FromArgb(255, pCD.ForeColor)
             Me.TabIndex = pCD.taborder
             Me.ReadOnly = pCD.isReadOnly
-            Me.ReadOnly = myPanel.LockedItem
+            If myPanel.LockedItem Then Me.ReadOnly = True
             MyBase.Name = pCD.name
             Name = pCD.name
             ManFlag = pCD.Mandatory
@@ -101,9 +101,9 @@ Friend Class FG_TextBox
                 Select Case myPanel.EAItem.xeaType  'now the datasource  determins the value
                     Case xeaObject.xeaObjectType.ElementItemType
                         ' For this source, DefaultValue must hold a valid GUID; the box then shows
-                        ' the element's own status.
+                        ' the status of the package with that GUID.
                         If pCD.Datasource = "Linked package status" AndAlso EAUtil.EAObjectChecks.ValidObjectGUID(EFCP.eaf_Repository, myCD.DefaultValue) Then
-                            Me.Text = myPanel.EAItem.getValue(EFCP.eaf_Repository, "element.Status")
+                            Me.Text = EFCP.eaf_Repository.GetElementByGuid(myCD.DefaultValue).Status
                         Else
                             Me.Text = myPanel.EAItem.getValue(EFCP.eaf_Repository, myCD.Datasource)
                         End If
@@ -194,7 +194,7 @@ Friend Class FG_TextBox
 
                         If myConfiguredPrograms.ContainsKey(fileExtension) = True Then ' extension is configured
                             defaultProgram = myConfiguredPrograms(fileExtension)
-                            Process.Start(defaultProgram, aFilenamePath)
+                            Process.Start(defaultProgram, """" & aFilenamePath & """")
                         Else
                             openGenFileFile(aFilenamePath)  ' this opens it with the default
                         End If
@@ -239,7 +239,7 @@ Friend Class FG_TextBox
                         End If
                         ' With no configured program, the chosen file is stored in the box but not
                         ' opened.
-                        If defaultProgram <> "" Then Process.Start(defaultProgram, aFilenamePath)
+                        If defaultProgram <> "" Then Process.Start(defaultProgram, """" & aFilenamePath & """")
                     End If
 
                 End If
@@ -304,6 +304,7 @@ Friend Class FG_TextBox
                         ' extension does not fall back to "*" in this menu.
                         fileExtension = "*"
                     End If
+                    defaultProgram = ""
                     If Not myConfiguredPrograms Is Nothing Then
                         If myConfiguredPrograms.ContainsKey(fileExtension) = True Then defaultProgram = myConfiguredPrograms(fileExtension)
                     End If
@@ -354,7 +355,7 @@ Friend Class FG_TextBox
     End Sub
     Private Sub RunProgram()
         Try
-            Process.Start(defaultProgram, filename)
+            Process.Start(defaultProgram, """" & filename & """")
         Catch ex As Exception
             PririLia.xeaLogger.reportException("Open configured program - context menu edit form exception ", ex.ToString)
         End Try
