@@ -306,6 +306,15 @@ Partial Class FB_Form
 
     Private ResizingFromFD As Boolean = False
 
+    ''' <summary>
+    ''' The strip's panel keeps its minimum height. Nothing changes when the window is too low for
+    ''' both panels' minimum sizes, where no distance is valid.
+    ''' </summary>
+    Private Sub placeStatusSplitter()
+        Dim lDistance As Integer = Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth
+        If lDistance >= Me.SC.Panel1MinSize Then Me.SC.SplitterDistance = lDistance
+    End Sub
+
 
     Private Sub FB_Form_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         If loadingflag Then Exit Sub ' to avoid statusbarmanagement
@@ -314,11 +323,7 @@ Partial Class FB_Form
 
         EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
         EFCP.eaf_FD.width = sender.width
-        ' The strip's panel keeps its minimum height. The update is skipped when the window is too
-        ' low for both panels' minimum sizes, where no distance is valid.
-        If Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth >= Me.SC.Panel1MinSize Then
-            Me.SC.SplitterDistance = Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth
-        End If
+        placeStatusSplitter()
         Me.Refresh()
         setTT(EFCP.eaf_FD.width, EFCP.eaf_FD.Height)
 
@@ -336,9 +341,7 @@ Partial Class FB_Form
         EFCP.eaf_FD.Height = getFDHeightFromFormHeight(sender.Height)
         EFCP.eaf_FD.width = sender.Width
 
-        If Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth >= Me.SC.Panel1MinSize Then
-            Me.SC.SplitterDistance = Me.SC.Height - Me.SC.Panel2MinSize - Me.SC.SplitterWidth
-        End If
+        placeStatusSplitter()
         Me.Refresh()
         setTT(EFCP.eaf_FD.width, EFCP.eaf_FD.Height)
 
